@@ -25,7 +25,7 @@ Public Class baixatitulo
     Public ClientScripts As New ClientScripts
     Public menu As New menu
     Public Validacao As New validate
-    Public util As New library.Utilitario
+    Public util As New Utilitario
     Public xmlfile As New xmlfile
     Public btnPesquisar As Button, btnIncluir As Button, btnExcluir As Button, btnAlterar As Button
     Public btnSalvar As Button, btnCancelar As Button

@@ -12,8 +12,8 @@ Public Class CadAluno
     Public alertas As Alerta = New Alerta
     Public ClientScripts As ClientScripts = New ClientScripts
     Public menu As menu = New menu
-    Public Validacao As Daldalin.functions.validate = New Daldalin.functions.validate
-    Public util As Daldalin.functions.Utilitario = New Daldalin.functions.Utilitario
+    Public Validacao As validate = New validate
+    Public util As Utilitario = New Utilitario
     Public xmlfile As xmlfile = New xmlfile
     Public Documento As String = System.Configuration.ConfigurationSettings.AppSettings("RelPath") & "\relcliente.RPT"
     Public Servidor As String = System.Configuration.ConfigurationSettings.AppSettings("RelServer")

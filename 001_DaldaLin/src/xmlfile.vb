@@ -1,0 +1,3 @@
+' Created by the pages, no member is used.
+Public Class xmlfile
+End Class
