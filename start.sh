@@ -18,7 +18,7 @@ mariadbd --user=root --datadir="$RUN/mariadb" --socket="$RUN/mysqld.sock" --port
   --lower_case_table_names=1 --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci \
   --pid-file="$RUN/mariadb.pid" >"$RUN/mariadb.log" 2>&1 &
 for i in $(seq 60); do mariadb-admin -S "$RUN/mysqld.sock" ping >/dev/null 2>&1 && break; sleep 1; done
-mariadb -S "$RUN/mysqld.sock" -e "CREATE DATABASE daldalin; CREATE USER 'daldalin'@'%' IDENTIFIED BY 'daldalin'; GRANT ALL ON daldalin.* TO 'daldalin'@'%';"
+mariadb -S "$RUN/mysqld.sock" -e "CREATE DATABASE daldalin; CREATE USER 'daldalin'@'localhost' IDENTIFIED BY 'daldalin'; GRANT ALL ON daldalin.* TO 'daldalin'@'localhost';"
 for f in "$ROOT"/db/*.sql; do mariadb -S "$RUN/mysqld.sock" daldalin < "$f"; done
 
 # The SQL Server stand-in (stubs/SqlServer) on 127.0.0.1:1433, handing requests to MariaDB.
