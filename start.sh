@@ -9,6 +9,7 @@ export MONO_IOMAP=all
 for p in "$RUN"/*.pid; do [ -f "$p" ] && kill "$(cat "$p")" 2>/dev/null || true; done
 sleep 1
 rm -rf "$RUN/mariadb"; mkdir -p "$RUN/digitalizacao"
+ln -sfn "$RUN/digitalizacao" "$ROOT/001_DaldaLin/src/digitalizacao"
 
 dotnet build "$ROOT/DaldaLin.sln" -nologo -v q
 
@@ -25,7 +26,7 @@ for f in "$ROOT"/db/*.sql; do mariadb -S "$RUN/mysqld.sock" daldalin < "$f"; don
 MARIADB_PORT=3307 nohup dotnet "$ROOT/stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll" >"$RUN/sqlserver.log" 2>&1 &
 echo $! > "$RUN/sqlserver.pid"
 
-# Each web root behind fastcgi-mono-server4, nginx in front.
+# Each web root behind fastcgi-mono-server4, nginx in front; nginx sends every spelling of a page name to its file.
 nohup fastcgi-mono-server4 /applications=/:"$ROOT/001_DaldaLin/src/" /socket=tcp:127.0.0.1:9000 >"$RUN/daldalin.log" 2>&1 &
 echo $! > "$RUN/daldalin.pid"
 if [ -f "$ROOT/002_RenvoDex/src/bin/RenvoDex.dll" ]; then
@@ -37,6 +38,7 @@ site() {
   server {
     listen 127.0.0.1:$1;
     root $2;
+$(for f in "$2"/*.aspx; do n=${f##*/}; echo "    rewrite (?i)^/${n%.aspx}\\.aspx\$ /$n last;"; done)
     location = / { return 302 /$3; }
     location / {
       include /etc/nginx/fastcgi_params;

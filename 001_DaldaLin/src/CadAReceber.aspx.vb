@@ -333,7 +333,7 @@ Public Class CadAReceber
         RotinasDll.AddValue("@MovDtVencimento", Validacao.nulo(edtRecDtVencimento.Text, "01/01/1900"), SqlDbType.SmallDateTime)
         RotinasDll.AddValue("@movDtPagamento", Validacao.nulo(RTrim(edtRecDtPagamento.Text), "01/01/1900"), SqlDbType.SmallDateTime)
         RotinasDll.AddValue("@MovDtCadastro", Validacao.nulo(RTrim(lbldatacadastro.Text), "01/01/1900"), SqlDbType.SmallDateTime)
-        RotinasDll.AddValue("@movDtCancelamento", Validacao.nulo(edtRecDtCancelamento.Text, 0), SqlDbType.Money)
+        RotinasDll.AddValue("@movDtCancelamento", Validacao.nulo(edtRecDtCancelamento.Text, "01/01/1900"), SqlDbType.SmallDateTime)
         RotinasDll.AddValue("@MovVlrDesconto", Validacao.nulo(edtRecVlrDesconto.Text, 0), SqlDbType.Money)
         RotinasDll.AddValue("@MovVlrJuros", Validacao.nulo(edtRecVlrJuros.Text, 0), SqlDbType.Money)
         RotinasDll.AddValue("@MovVlrEncargos", Validacao.nulo(edtRecVlrEncargos.Text, 0), SqlDbType.Money)
@@ -355,6 +355,7 @@ Public Class CadAReceber
             If dr.Read() Then
                 If RTrim(edtflagincatu.Value) = "I" Then
                     lblreccodigo.Text = dr("Codigo")
+                    edtMovCodigo.Value = dr("MovCodigo")
                     ClientScripts.ClientAlert("O Registro foi Incluído com sucesso!")
                 Else
                     lblreccodigo.Text = dr("Codigo")

@@ -560,7 +560,7 @@ Public Class PlanoConta
 
     Private Sub BtnItens_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnItens.Click
         ' The line-items page receives the code currently in lblPlcCodigo.
-        Response.Redirect("PlanoContaItens.aspx?plccodigo=" + Me.lblPlcCodigo.Text)
+        Response.Redirect("planoconta_item.aspx?plccodigo=" + Me.lblPlcCodigo.Text)
     End Sub
 
 End Class

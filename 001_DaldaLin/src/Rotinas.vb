@@ -24,6 +24,7 @@ Public Class Rotinas
             Dim adaptador As New SqlDataAdapter(Sql, conexao)
             adaptador.Fill(tabela)
         End Using
+        Lista.SelectedValue = Nothing ' a value selected before (e.g. a placeholder) is not in the new rows
         Lista.DataSource = tabela
         Lista.DataTextField = Texto
         Lista.DataValueField = Valor

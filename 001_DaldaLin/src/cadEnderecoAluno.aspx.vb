@@ -181,7 +181,7 @@ Public Class CadEnderecoAluno
     End Sub
 
     Public Sub gotoMatricula(ByVal sender As Object, ByVal e As EventArgs)
-        Response.Redirect("cadAluTurma.aspx?alucodigo=" & LBLALUCODIGO.Text)
+        Response.Redirect("cadalututurma.aspx?alucodigo=" & LBLALUCODIGO.Text)
     End Sub
 
     Public Sub gotoPagamentAluno(ByVal sender As Object, ByVal e As EventArgs)

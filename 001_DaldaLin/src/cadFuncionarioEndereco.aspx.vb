@@ -147,7 +147,7 @@ Public Class CadFuncionarioEndereco
         Response.Redirect("cadFuncionario.aspx?Funcodigo=" & LBLALUCODIGO.Text)
     End Sub
     Public Sub gotoEndereco(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Response.Redirect("cadEnderecoFuncionario.aspx?Funcodigo=" & LBLALUCODIGO.Text)
+        Response.Redirect("cadFuncionarioEndereco.aspx?Funcodigo=" & LBLALUCODIGO.Text)
     End Sub
     Public Sub MenuSecundario_Cadastro()
         btnFuncionario.Enabled = False

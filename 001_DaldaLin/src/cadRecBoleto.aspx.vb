@@ -152,7 +152,7 @@ Public Class CadRecBoleto
     End Sub
 
     Public Sub gotoMatricula(ByVal sender As Object, ByVal e As System.EventArgs)
-        Response.Redirect("cadAluTurma.aspx?alucodigo=" & lblalucodigo.Text)
+        Response.Redirect("cadalututurma.aspx?alucodigo=" & lblalucodigo.Text)
     End Sub
 
     Public Sub gotoPagamentAluno(ByVal sender As Object, ByVal e As System.EventArgs)

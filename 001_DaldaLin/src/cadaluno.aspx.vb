@@ -211,7 +211,7 @@ Public Class CadAluno
     End Sub
 
     Public Sub gotoMatricula(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Response.Redirect("cadAluTurma.aspx?alucodigo=" & lblAluCodigo.Text)
+        Response.Redirect("cadalututurma.aspx?alucodigo=" & lblAluCodigo.Text)
 
     End Sub
 

@@ -217,7 +217,7 @@ Public Class CadAluTurma
         Response.Redirect("cadEnderecoAluno.aspx?alucodigo=" & lblalucodigo.Text)
     End Sub
     Sub gotoMatricula(ByVal sender As Object, ByVal e As EventArgs)
-        Response.Redirect("cadAluTurma.aspx?alucodigo=" & lblalucodigo.Text)
+        Response.Redirect("cadalututurma.aspx?alucodigo=" & lblalucodigo.Text)
     End Sub
     ''' <summary>
     ''' Like the other redirects here, this passes the current student code, which is empty when no

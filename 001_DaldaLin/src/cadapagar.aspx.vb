@@ -324,7 +324,7 @@ Public Class CadAPagar
         RotinasDll.AddValue("@MovDtVencimento", Validacao.nulo(edtRecDtVencimento.Text, "01/01/1900"), SqlDbType.SmallDateTime)
         RotinasDll.AddValue("@movDtPagamento", Validacao.nulo(RTrim(edtRecDtPagamento.Text), "01/01/1900"), SqlDbType.SmallDateTime)
         RotinasDll.AddValue("@MovDtCadastro", Validacao.nulo(RTrim(lbldatacadastro.Text), "01/01/1900"), SqlDbType.SmallDateTime)
-        RotinasDll.AddValue("@movDtCancelamento", Validacao.nulo(edtRecDtCancelamento.Text, 0), SqlDbType.Money)
+        RotinasDll.AddValue("@movDtCancelamento", Validacao.nulo(edtRecDtCancelamento.Text, "01/01/1900"), SqlDbType.SmallDateTime)
         RotinasDll.AddValue("@MovVlrDesconto", Validacao.nulo(edtRecVlrDesconto.Text, 0), SqlDbType.Money)
         RotinasDll.AddValue("@MovVlrJuros", Validacao.nulo(edtRecVlrJuros.Text, 0), SqlDbType.Money)
         RotinasDll.AddValue("@MovVlrEncargos", Validacao.nulo(edtRecVlrEncargos.Text, 0), SqlDbType.Money)
@@ -347,6 +347,7 @@ Public Class CadAPagar
             If dr.Read() Then
                 If RTrim(edtflagincatu.Value) = "I" Then
                     lblpagcodigo.Text = dr("Codigo")
+                    edtMovCodigo.Value = dr("MovCodigo")
                     ClientScripts.ClientAlert("O Registro foi Incluído com sucesso!")
                 Else
                     lblpagcodigo.Text = dr("Codigo")
@@ -364,7 +365,7 @@ Public Class CadAPagar
     End Sub
     Sub ExcluiRegistro()
 
-        If (Not RTrim(lstTicDescricao.SelectedValue) = "") And RTrim(Not lstTicDescricao.SelectedValue = "0") Then
+        If (Not RTrim(edtMovCodigo.Value) = "") And RTrim(Not edtMovCodigo.Value = "0") Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiContaaPagar", "StoredProcedure")
             RotinasDll.AddValue("@movCodigo", edtMovCodigo.Value, SqlDbType.Int)

@@ -128,7 +128,7 @@ Public class cadAlunoDigitalizacao
     End Sub
 
     Sub gotoMatricula(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Response.Redirect("cadAluTurma.aspx?alucodigo=" & LBLALUCODIGO.Text)
+        Response.Redirect("cadalututurma.aspx?alucodigo=" & LBLALUCODIGO.Text)
     End Sub
 
     Sub gotoPagamentAluno(ByVal sender As System.Object, ByVal e As System.EventArgs)

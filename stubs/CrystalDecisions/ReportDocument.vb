@@ -42,27 +42,34 @@ Namespace CrystalDecisions.CrystalReports.Engine
             End If
         End Sub
 
-        ' One page, one Helvetica text line per entry; offsets of the five objects go into the xref table.
-        Private Shared Function Pdf(ByVal linhas As IEnumerable(Of String)) As Byte()
-            Dim texto As New StringBuilder("BT /F1 9 Tf 40 800 Td 11 TL")
-            For Each l As String In linhas
-                texto.Append(" (" & l.Replace("\", "\\").Replace("(", "\(").Replace(")", "\)").Replace(vbTab, "  ") & ") '")
+        ' Helvetica text lines, 70 to a page; each page is a page object and its content stream, after the catalog,
+        ' the page tree and the font; the xref table holds every object's offset.
+        Private Shared Function Pdf(ByVal linhas As List(Of String)) As Byte()
+            Dim latin1 As Encoding = Encoding.GetEncoding(28591)
+            Dim paginas As Integer = Math.Max(1, (linhas.Count + 69) \ 70)
+            Dim kids As New StringBuilder
+            Dim objetos As New List(Of String)({"", "", "<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica /Encoding /WinAnsiEncoding >>"})
+            For p As Integer = 0 To paginas - 1
+                Dim texto As New StringBuilder("BT /F1 9 Tf 40 800 Td 11 TL")
+                For Each l As String In linhas.GetRange(p * 70, Math.Min(70, linhas.Count - p * 70))
+                    texto.Append(" (" & l.Replace("\", "\\").Replace("(", "\(").Replace(")", "\)").Replace(vbTab, "  ") & ") '")
+                Next
+                texto.Append(" ET")
+                kids.Append(" " & (objetos.Count + 1) & " 0 R")
+                objetos.Add("<< /Type /Page /Parent 2 0 R /MediaBox [0 0 595 842] /Contents " & (objetos.Count + 2) & " 0 R /Resources << /Font << /F1 3 0 R >> >> >>")
+                objetos.Add("<< /Length " & latin1.GetByteCount(texto.ToString()) & " >>" & vbLf & "stream" & vbLf & texto.ToString() & vbLf & "endstream")
             Next
-            texto.Append(" ET")
-            Dim corpo As String = texto.ToString()
-            Dim objetos As String() = {"<< /Type /Catalog /Pages 2 0 R >>", "<< /Type /Pages /Kids [3 0 R] /Count 1 >>",
-                "<< /Type /Page /Parent 2 0 R /MediaBox [0 0 595 842] /Contents 4 0 R /Resources << /Font << /F1 5 0 R >> >> >>",
-                "<< /Length " & Encoding.GetEncoding(28591).GetByteCount(corpo) & " >>" & vbLf & "stream" & vbLf & corpo & vbLf & "endstream",
-                "<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica /Encoding /WinAnsiEncoding >>"}
+            objetos(0) = "<< /Type /Catalog /Pages 2 0 R >>"
+            objetos(1) = "<< /Type /Pages /Kids [" & kids.ToString() & " ] /Count " & paginas & " >>"
             Dim sb As New StringBuilder("%PDF-1.4" & vbLf)
-            Dim xref As New StringBuilder("xref" & vbLf & "0 6" & vbLf & "0000000000 65535 f " & vbLf)
-            For i As Integer = 0 To objetos.Length - 1
+            Dim xref As New StringBuilder("xref" & vbLf & "0 " & (objetos.Count + 1) & vbLf & "0000000000 65535 f " & vbLf)
+            For i As Integer = 0 To objetos.Count - 1
                 xref.Append(sb.Length.ToString("0000000000") & " 00000 n " & vbLf)
                 sb.Append((i + 1) & " 0 obj" & vbLf & objetos(i) & vbLf & "endobj" & vbLf)
             Next
             Dim inicio As Integer = sb.Length
-            sb.Append(xref.ToString() & "trailer << /Size 6 /Root 1 0 R >>" & vbLf & "startxref" & vbLf & inicio & vbLf & "%%EOF" & vbLf)
-            Return Encoding.GetEncoding(28591).GetBytes(sb.ToString())
+            sb.Append(xref.ToString() & "trailer << /Size " & (objetos.Count + 1) & " /Root 1 0 R >>" & vbLf & "startxref" & vbLf & inicio & vbLf & "%%EOF" & vbLf)
+            Return latin1.GetBytes(sb.ToString())
         End Function
     End Class
 End Namespace

@@ -27,12 +27,17 @@ Public Class ObjectList
     Inherits WebControls.GridView
 
     ' A data reader is read into a table at once (the caller closes it right after), whose columns the grid shows.
-    Public Overrides Sub DataBind()
-        If TypeOf DataSource Is Data.IDataReader Then
-            Dim tabela As New Data.DataTable
-            tabela.Load(CType(DataSource, Data.IDataReader))
-            DataSource = tabela
-        End If
-        MyBase.DataBind()
-    End Sub
+    Public Overrides Property DataSource As Object
+        Get
+            Return MyBase.DataSource
+        End Get
+        Set(value As Object)
+            If TypeOf value Is Data.IDataReader Then
+                Dim tabela As New Data.DataTable
+                tabela.Load(CType(value, Data.IDataReader))
+                value = tabela
+            End If
+            MyBase.DataSource = value
+        End Set
+    End Property
 End Class
