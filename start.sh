@@ -8,7 +8,7 @@ export MONO_IOMAP=all
 # Stop what an earlier start left running.
 for p in "$RUN"/*.pid; do [ -f "$p" ] && kill "$(cat "$p")" 2>/dev/null || true; done
 sleep 1
-rm -rf "$RUN/mariadb"; mkdir -p "$RUN/digitalizacao"
+rm -rf "$RUN/mariadb" "$RUN/digitalizacao"; mkdir -p "$RUN/digitalizacao"
 ln -sfn "$RUN/digitalizacao" "$ROOT/001_DaldaLin/src/digitalizacao"
 
 dotnet build "$ROOT/DaldaLin.sln" -nologo -v q

@@ -323,6 +323,7 @@ Public Class baixatitulo
         ' dgalterar still holds the rows from the last search through view state, so no query runs
         ' here.
         Me.pnlAlterar.Visible = True
+        Me.dgalterar.Enabled = True
         Me.pnlVisualizar.Visible = False
         Me.btnalterargrid.Visible = False
         Me.btnSalvarGrid.Visible = True

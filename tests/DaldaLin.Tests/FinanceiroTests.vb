@@ -119,6 +119,8 @@ Public Class FinanceiroTests
         n.Enviar("btnSalvarGrid", campo("edtgriddtpag"), "11/03/2031", campo("edtgriddtconc"), "12/03/2031", campo("lstgriddtpag"), "S")
         Assert.Contains("TODOS OS TITULOS COM DATA PAGAMENTO E DATA CONCILIAÇÃO FORAM BAIXADOS COM SUCESSO!", n.Alertas())
         Assert.Matches("11/03/2031.*12/03/2031.*>S<", Linha(n, t(0)))
+        n.Enviar("btnalterargrid")
+        Assert.False(n.Desabilitado(campo("edtgriddtpag")))
         n.Abrir("CadAReceber.aspx?MOVCodigo=" & t(0))
         Assert.Equal("S", n.Valor("lstRecFlagBaixa"))
     End Sub
