@@ -162,7 +162,6 @@ Public Class PessoasTests
         Escolher(n, "150,50")
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "lblpgtefetuado", "S", "lbldtpag", "11/02/2025", "edtRecVlrTotalRecebido", "160,00")
-        Console.WriteLine(String.Join("|", n.Alertas())) : IO.File.WriteAllText("/tmp/p6/rec.html", n.Html)
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Matches("<td>160,00</td><td>10/02/2025</td><td>S</td>", n.Html)
         Escolher(n, "160,00")
