@@ -1,9 +1,5 @@
 ' Access control: profiles, users, screen permissions (CadAcesso) and the button flags they give a user.
 Public Class AcessoTests
-    Private Shared Function Novo() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     ' The __doPostBack target of the grid link named texto in the row that shows celula.
     Private Shared Function Link(ByVal n As Navegador, ByVal celula As String, ByVal texto As String) As String
         Return Alvo(Linha(n, celula), texto)
@@ -13,22 +9,12 @@ Public Class AcessoTests
         Return Regex.Match(html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;&#39;\)"">" & texto).Groups(1).Value
     End Function
 
-    Private Shared Function Linha(ByVal n As Navegador, ByVal celula As String) As String
-        Return Regex.Match(n.Html, "<tr[^>]*>(?:(?!</tr>).)*>\s*" & Regex.Escape(celula) & "\s*<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline).Value
-    End Function
-
     Private Shared Sub IncluirPerfil(ByVal n As Navegador, ByVal codigo As String)
-        n.Abrir("CadAcessoPerfil.aspx")
-        n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtPerCodigo", codigo, "edtPerDescricao", "Perfil " & codigo)
-        Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
+        Incluir(n, "CadAcessoPerfil.aspx", "edtPerCodigo", codigo, "edtPerDescricao", "Perfil " & codigo)
     End Sub
 
     Private Shared Sub IncluirUsuario(ByVal n As Navegador, ByVal login As String, ByVal perfil As String)
-        n.Abrir("CadAcessoUsuario.aspx")
-        n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtUsuLogin", login, "edtUsuNome", "Nome " & login, "edtNewSenha", "s" & login, "lstPerCodigo", perfil)
-        Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
+        Incluir(n, "CadAcessoUsuario.aspx", "edtUsuLogin", login, "edtUsuNome", "Nome " & login, "edtNewSenha", "s" & login, "lstPerCodigo", perfil)
     End Sub
 
     ' On CadAcesso: shows the profile's screens of module ACE, then edits the row of tela with the five flags.
@@ -51,7 +37,7 @@ Public Class AcessoTests
 
     <Fact>
     Public Sub PerfilIncluiAbreAlteraEExclui()
-        Dim n As New Navegador, codigo As String = Novo()
+        Dim n As New Navegador, codigo As String = Unico()
         n.Entrar()
         IncluirPerfil(n, codigo)
         n.Evento("lnkDgConsulta")
@@ -69,7 +55,7 @@ Public Class AcessoTests
 
     <Fact>
     Public Sub UsuarioIncluiRecusaLoginRepetidoAlteraEExclui()
-        Dim n As New Navegador, codigo As String = Novo(), login As String = "u" & Novo()
+        Dim n As New Navegador, codigo As String = Unico(), login As String = Unico("u")
         n.Entrar()
         IncluirPerfil(n, codigo)
         n.Abrir("CadAcessoUsuario.aspx")
@@ -96,7 +82,7 @@ Public Class AcessoTests
 
     <Fact>
     Public Sub PermissoesIncluiTelasPermiteTodasEAlteraUmaTela()
-        Dim n As New Navegador, codigo As String = Novo()
+        Dim n As New Navegador, codigo As String = Unico()
         n.Entrar()
         IncluirPerfil(n, codigo)
         n.Abrir("CadAcesso.aspx")
@@ -120,7 +106,7 @@ Public Class AcessoTests
 
     <Fact>
     Public Sub BotaoSegueAPermissaoDoPerfil()
-        Dim n As New Navegador, codigo As String = Novo(), login As String = "u" & Novo()
+        Dim n As New Navegador, codigo As String = Unico(), login As String = Unico("u")
         n.Entrar()
         IncluirPerfil(n, codigo)
         IncluirUsuario(n, login, codigo)

@@ -1,33 +1,11 @@
 ' Registers (issue 5): banks, agencies, accounts, account types, classifications, title descriptions, address and
 ' employee types, courses and classes. Each page: include, find it in the grid, open it, change it (delete where enabled).
 Public Class CadastrosTests
-    Private Shared Function Unico(ByVal prefixo As String) As String
-        Return prefixo & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    ' The code in grid cell 0 of the row whose next cell shows the text.
-    Private Shared Function Codigo(ByVal n As Navegador, ByVal texto As String) As String
-        Return Regex.Match(n.Html, "<td>(\d+)</td><td>" & Regex.Escape(texto) & "</td>").Groups(1).Value
-    End Function
-
-    ' Clicks the Abrir link of the grid row showing the text.
-    Private Shared Sub AbrirLinha(ByVal n As Navegador, ByVal texto As String)
-        Dim linha = Regex.Match(n.Html, "<td>" & Regex.Escape(texto) & "</td>.*?__doPostBack\(&#39;([^&]+)&#39;")
-        Assert.True(linha.Success, texto & " is not in the grid")
-        n.Evento(linha.Groups(1).Value)
-    End Sub
-
-    ' Signs in, opens the page, Incluir, Salvar with the fields given (each one open to the user).
+    ' Signs in, then Dados.Incluir.
     Private Shared Function Incluir(ByVal pagina As String, ParamArray campos() As String) As Navegador
         Dim n As New Navegador
         n.Entrar()
-        n.Abrir(pagina)
-        n.Enviar("btnIncluir")
-        For i = 0 To campos.Length - 1 Step 2
-            Assert.False(n.Desabilitado(campos(i)), campos(i) & " is disabled")
-        Next
-        n.Enviar("btnSalvar", campos)
-        Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
+        Dados.Incluir(n, pagina, campos)
         Return n
     End Function
 
@@ -35,7 +13,7 @@ Public Class CadastrosTests
     ' read-only), then Alterar and Salvar with the name & " alt", which the grid then shows.
     Private Shared Function IncluirAbrirAlterar(ByVal pagina As String, ByVal campo As String, ByVal nome As String, ParamArray outros() As String) As Navegador
         Dim n = Incluir(pagina, {campo, nome}.Concat(outros).ToArray())
-        AbrirLinha(n, nome)
+        Clicar(n, nome)
         For i = 0 To outros.Length - 1 Step 2
             Assert.Equal(outros(i + 1), n.Valor(outros(i)))
         Next
@@ -49,7 +27,7 @@ Public Class CadastrosTests
     End Function
 
     Private Shared Sub Excluir(ByVal n As Navegador, ByVal nome As String)
-        AbrirLinha(n, nome)
+        Clicar(n, nome)
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain("<td>" & nome & "</td>", n.Html)
@@ -57,22 +35,22 @@ Public Class CadastrosTests
 
     <Fact>
     Public Sub Banco()
-        IncluirAbrirAlterar("CadBanco.aspx", "edtBcnDescricao", Unico("Banco"))
+        IncluirAbrirAlterar("CadBanco.aspx", "edtBcnDescricao", Unico("Banco "))
     End Sub
 
     <Fact>
     Public Sub Agencia()
-        Dim banco = Unico("Banco")
+        Dim banco = Unico("Banco ")
         Dim bcn = Codigo(Incluir("CadBanco.aspx", "edtBcnDescricao", banco), banco)
-        IncluirAbrirAlterar("CadAgencia.aspx", "edtAgeDescricao", Unico("Agencia"), "lstBcnCodigo", bcn)
+        IncluirAbrirAlterar("CadAgencia.aspx", "edtAgeDescricao", Unico("Agencia "), "lstBcnCodigo", bcn)
     End Sub
 
     <Fact>
     Public Sub ContaBanco()
-        Dim banco = Unico("Banco"), agencia = Unico("Agencia")
+        Dim banco = Unico("Banco "), agencia = Unico("Agencia ")
         Dim bcn = Codigo(Incluir("CadBanco.aspx", "edtBcnDescricao", banco), banco)
         Dim age = Codigo(Incluir("CadAgencia.aspx", "edtAgeDescricao", agencia, "lstBcnCodigo", bcn), agencia)
-        IncluirAbrirAlterar("cadContaBanco.aspx", "edtCbcDescricao", Unico("Conta"), "lstageCodigo", age, "lsttcocodigo", "2")
+        IncluirAbrirAlterar("cadContaBanco.aspx", "edtCbcDescricao", Unico("Conta "), "lstageCodigo", age, "lsttcocodigo", "2")
     End Sub
 
     <Fact>
@@ -92,28 +70,28 @@ Public Class CadastrosTests
 
     <Fact>
     Public Sub Classificacao()
-        IncluirAbrirAlterar("CadClassificacao.aspx", "edtClsDescricao", Unico("Classificacao"))
+        IncluirAbrirAlterar("CadClassificacao.aspx", "edtClsDescricao", Unico("Classificacao "))
     End Sub
 
     <Fact>
     Public Sub DescricaoTitulo()
-        IncluirAbrirAlterar("CadDescricaoTitulo.aspx", "edtTicDescricao", Unico("Titulo"), "lstClsCodigo", "1")
+        IncluirAbrirAlterar("CadDescricaoTitulo.aspx", "edtTicDescricao", Unico("Titulo "), "lstClsCodigo", "1")
     End Sub
 
     <Fact>
     Public Sub TipoEndereco()
-        IncluirAbrirAlterar("CadTipoEndereco.aspx", "edtTenDescricao", Unico("Endereco"))
+        IncluirAbrirAlterar("CadTipoEndereco.aspx", "edtTenDescricao", Unico("Endereco "))
     End Sub
 
     <Fact>
     Public Sub TipoFuncionario()
-        Dim nome = Unico("Funcionario")
+        Dim nome = Unico("Funcionario ")
         Excluir(IncluirAbrirAlterar("CadTipoFuncionario.aspx", "edtTFuDescricao", nome, "rdbTfuFlagSituacao", "I"), nome & " alt")
     End Sub
 
     <Fact>
     Public Sub Curso()
-        Dim nome = Unico("Curso")
+        Dim nome = Unico("Curso ")
         Dim n = IncluirAbrirAlterar("cadCurso.aspx", "edtDescricao", nome, "edtCargaHoraria", "40", "rdbCurFlagSituacao", "I")
         Assert.Contains("<td>" & nome & " alt</td><td>40</td><td>" & DateTime.Now.ToString("dd/MM/yyyy") & "</td>", n.Html)
         Excluir(n, nome & " alt")
@@ -121,14 +99,14 @@ Public Class CadastrosTests
 
     <Fact>
     Public Sub Turma()
-        Dim curso = Unico("Curso"), nome = Unico("Turma")
+        Dim curso = Unico("Curso "), nome = Unico("Turma ")
         Dim cur = Codigo(Incluir("cadCurso.aspx", "edtDescricao", curso, "edtCargaHoraria", "40"), curso)
         Excluir(IncluirAbrirAlterar("CadTurma.aspx", "edtTurDescricao", nome, "lstCurCodigo", cur, "lstTurPeriodo", "3"), nome & " alt")
     End Sub
 
     <Fact>
     Public Sub CampoObrigatorioVazioMostraAlertaENaoGrava()
-        Dim n As New Navegador, nome = Unico("Curso")
+        Dim n As New Navegador, nome = Unico("Curso ")
         n.Entrar()
         n.Abrir("cadCurso.aspx")
         n.Enviar("btnIncluir")

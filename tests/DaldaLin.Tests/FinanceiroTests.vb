@@ -1,47 +1,6 @@
 ' Receivables (CadAReceber.aspx), payables (cadapagar.aspx), write-off (baixatitulo.aspx) and the scanned documents
 ' of a movement (Digitalizar.aspx).
 Public Class FinanceiroTests
-    ' Rows of other areas (bank account, supplier) go straight into MariaDB; returns what the query prints.
-    Private Shared Function Sql(ByVal texto As String) As String
-        Dim info As New Diagnostics.ProcessStartInfo("mariadb") With {.RedirectStandardOutput = True}
-        For Each a In {"-S", "/tmp/daldalin/mysqld.sock", "daldalin", "-N", "-e", texto}
-            info.ArgumentList.Add(a)
-        Next
-        Using p = Diagnostics.Process.Start(info)
-            Dim saida = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return saida.Trim()
-        End Using
-    End Function
-
-    ' The grid row (<tr>) holding a cell or link with the given text; "" when none.
-    Private Shared Function Linha(ByVal n As Navegador, ByVal texto As String) As String
-        Return Regex.Match(n.Html, "<tr[^>]*>(?:(?!</tr>).)*>" & Regex.Escape(texto) & "<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline).Value
-    End Function
-
-    ' Clicks the grid link of the row holding the given text.
-    Private Shared Sub Clicar(ByVal n As Navegador, ByVal texto As String)
-        n.Evento(Regex.Match(Linha(n, texto), "__doPostBack\(&#39;([^&]+)&#39;").Groups(1).Value)
-    End Sub
-
-    ' Signs in and includes a title of 150,50 due 10/03/2031 on a new account and supplier.
-    ' Returns {movement code, account code, supplier code}.
-    Private Shared Function NovoTitulo(ByVal n As Navegador, ByVal pagina As String) As String()
-        Dim c = Sql("INSERT INTO banco (BcnDescricao) VALUES ('Banco F'); INSERT INTO agencia (AgeDescricao, BcnCodigo) VALUES ('Ag F', LAST_INSERT_ID()); INSERT INTO contabanco (CbcDescricao, AgeCodigo, TcoCodigo) VALUES ('Conta " & Guid.NewGuid().ToString("N").Substring(0, 8) & "', LAST_INSERT_ID(), 1); SET @c = LAST_INSERT_ID(); INSERT INTO cadastro (TcadCodigo, AluNome) VALUES (3, 'Fornecedor F'); SELECT @c, LAST_INSERT_ID();").Split(vbTab)
-        n.Entrar()
-        n.Abrir(pagina)
-        n.Enviar("btnIncluir")
-        n.Evento("lstClsDescricao", "", "lstClsDescricao", "1")
-        n.Enviar("btnSalvar", "lstTicDescricao", "1", "lstFpgCodigo", "2", "lstfuncodigo", c(1), "lstconta", c(0), "edtRecDtVencimento", "10/03/2031", "edtRecVlrTotalRecebido", "150,50")
-        Return {n.Valor("edtMovCodigo"), c(0), c(1)}
-    End Function
-
-    ' Opens the search panel and searches by the title's account.
-    Private Shared Sub Pesquisar(ByVal n As Navegador, ByVal t() As String)
-        n.Enviar("btnPesquisar")
-        n.Enviar("Button1", "lstPesConta", t(1))
-    End Sub
-
     <Theory, InlineData("CadAReceber.aspx", "lblreccodigo"), InlineData("cadapagar.aspx", "lblpagcodigo")>
     Public Sub IncluirTitulo(ByVal pagina As String, ByVal codigo As String)
         Dim n As New Navegador
@@ -55,7 +14,7 @@ Public Class FinanceiroTests
     Public Sub PesquisarTitulo(ByVal pagina As String)
         Dim n As New Navegador
         Dim t = NovoTitulo(n, pagina)
-        Pesquisar(n, t)
+        Pesquisar(n, t(1))
         Assert.Matches("10/03/2031.*150,50.*>N<", Linha(n, t(0)))
         n.Enviar("Button1", "lstPesConta", t(1), "lsttipovalor", "<", "edtPEsValor", "100")
         Assert.Equal("", Linha(n, t(0)))
@@ -66,7 +25,7 @@ Public Class FinanceiroTests
         Dim n As New Navegador
         Dim t = NovoTitulo(n, pagina)
         n.Abrir(pagina)
-        Pesquisar(n, t)
+        Pesquisar(n, t(1))
         Clicar(n, t(0))
         Assert.Equal("150,5000", n.Valor("edtRecVlrTotalRecebido"))
         Assert.Equal("10/03/2031", n.Valor("edtRecDtVencimento"))
@@ -125,31 +84,11 @@ Public Class FinanceiroTests
         Assert.Equal("S", n.Valor("lstRecFlagBaixa"))
     End Sub
 
-    ' Posts the current form as multipart/form-data, as a browser sends a file upload, through the Navegador's own
-    ' client (its sign-in cookie) and its form values.
-    Private Shared Sub EnviarArquivo(ByVal n As Navegador, ByVal botao As String, ByVal arquivo As String, ByVal conteudo As String, ParamArray campos() As String)
-        Dim privado = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Dim valores = CType(GetType(Navegador).GetMethod("ValoresDoFormulario", privado).Invoke(n, {False}), Dictionary(Of String, String))
-        valores(botao) = botao
-        For i = 0 To campos.Length - 1 Step 2
-            valores(campos(i)) = campos(i + 1)
-        Next
-        Dim corpo As New MultipartFormDataContent
-        For Each v In valores
-            corpo.Add(New StringContent(v.Value), v.Key)
-        Next
-        corpo.Add(New ByteArrayContent(Text.Encoding.UTF8.GetBytes(conteudo)), "filUpload", arquivo)
-        Dim acao = WebUtility.HtmlDecode(Regex.Match(n.Html, "<form[^>]*action=""([^""]*)""").Groups(1).Value)
-        Dim resposta = CType(GetType(Navegador).GetField("cliente", privado).GetValue(n), HttpClient).PostAsync(New Uri(n.Url, acao), corpo).Result
-        n.Url = resposta.RequestMessage.RequestUri
-        n.Html = resposta.Content.ReadAsStringAsync().Result
-    End Sub
-
     ' A new receivable, its Digitalizar button and the upload of nota.txt described "Nota fiscal"; returns the movement.
     Private Shared Function NovoArquivo(ByVal n As Navegador) As String
         Dim m = NovoTitulo(n, "CadAReceber.aspx")(0)
         n.Enviar("btndigitalizar")
-        EnviarArquivo(n, "btnArmazenar", "nota.txt", "Nota " & m, "edtOpeCaminho", "nota.txt", "edtExtensao", "txt", "edtdescricao", "Nota fiscal")
+        n.EnviarArquivo("btnArmazenar", "filUpload", "nota.txt", Text.Encoding.UTF8.GetBytes("Nota " & m), "edtOpeCaminho", "nota.txt", "edtExtensao", "txt", "edtdescricao", "Nota fiscal")
         Return m
     End Function
 

@@ -16,13 +16,18 @@ Public Class Navegador
 
     ' Posts the current form. campos: name/value pairs that replace or add to the form's own values.
     Public Function Enviar(ByVal botao As String, ParamArray campos() As String) As String
-        Dim valores As Dictionary(Of String, String) = ValoresDoFormulario()
-        If botao IsNot Nothing Then valores(botao) = Atributo(Tag("input", botao), "value")
-        For i As Integer = 0 To campos.Length - 1 Step 2
-            valores(campos(i)) = campos(i + 1)
+        Return Postar(New FormUrlEncodedContent(Formulario(botao, campos)))
+    End Function
+
+    ' Posts the current form as multipart/form-data, as a browser sends a file upload: the bytes go as the file
+    ' nomeArquivo of the file input campoArquivo.
+    Public Function EnviarArquivo(ByVal botao As String, ByVal campoArquivo As String, ByVal nomeArquivo As String, ByVal bytes() As Byte, ParamArray campos() As String) As String
+        Dim corpo As New MultipartFormDataContent
+        For Each v As KeyValuePair(Of String, String) In Formulario(botao, campos)
+            corpo.Add(New StringContent(v.Value), v.Key)
         Next
-        Dim acao As String = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""").Groups(1).Value)
-        Return Receber(cliente.PostAsync(New Uri(Url, acao), New FormUrlEncodedContent(valores)).Result)
+        corpo.Add(New ByteArrayContent(bytes), campoArquivo, nomeArquivo)
+        Return Postar(corpo)
     End Function
 
     ' A postback raised by a control (a link button, a grid command, an AutoPostBack list).
@@ -50,6 +55,21 @@ Public Class Navegador
 
     Public Function Desabilitado(ByVal nome As String) As Boolean
         Return Regex.IsMatch(Tag("(?:input|select|textarea)", nome), "disabled=")
+    End Function
+
+    ' The form's own values, the button pressed and the name/value pairs given.
+    Private Function Formulario(ByVal botao As String, ByVal campos() As String) As Dictionary(Of String, String)
+        Dim valores As Dictionary(Of String, String) = ValoresDoFormulario()
+        If botao IsNot Nothing Then valores(botao) = Atributo(Tag("input", botao), "value")
+        For i As Integer = 0 To campos.Length - 1 Step 2
+            valores(campos(i)) = campos(i + 1)
+        Next
+        Return valores
+    End Function
+
+    Private Function Postar(ByVal corpo As HttpContent) As String
+        Dim acao As String = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""").Groups(1).Value)
+        Return Receber(cliente.PostAsync(New Uri(Url, acao), corpo).Result)
     End Function
 
     Private Function Receber(ByVal resposta As HttpResponseMessage) As String

@@ -1,71 +1,10 @@
 ' Students, their addresses, enrolment and its charge, documents page; employees and their addresses.
 Public Class PessoasTests
-    ' Rows of other areas (course, class, bank account, salesperson) go straight into MariaDB; returns what it prints.
-    Private Shared Function Sql(ByVal texto As String) As String
-        Dim info As New Diagnostics.ProcessStartInfo("mariadb") With {.RedirectStandardOutput = True}
-        For Each a In {"-S", "/tmp/daldalin/mysqld.sock", "daldalin", "-N", "-e", texto}
-            info.ArgumentList.Add(a)
-        Next
-        Using p = Diagnostics.Process.Start(info)
-            Dim saida = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return saida.Trim()
-        End Using
-    End Function
-
-    Private Shared Function Nome(ByVal prefixo As String) As String
-        Return prefixo & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function Rotulo(ByVal n As Navegador, ByVal id As String) As String
-        Return Regex.Match(n.Html, "id=""" & id & """[^>]*>([^<]*)<").Groups(1).Value
-    End Function
-
-    ' Clicks the grid link of the row holding the given text.
-    Private Shared Sub Escolher(ByVal n As Navegador, ByVal texto As String)
-        Dim linha = Regex.Match(n.Html, "<tr[^>]*>(?:(?!</tr>).)*>" & Regex.Escape(texto) & "<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline).Value
-        n.Evento(Regex.Match(linha, "__doPostBack\(&#39;([^&]+)&#39;").Groups(1).Value)
-    End Sub
-
-    ' A student saved through cadaluno; returns its code.
-    Private Shared Function NovoAluno(ByVal n As Navegador, ByVal aluno As String) As String
-        n.Abrir("cadaluno.aspx")
-        n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtAluNome", aluno, "edtAluDataNasc", "03/05/2001", "edtAluCPF", "111", "edtAluRG", "222")
-        Return Rotulo(n, "lblAluCodigo")
-    End Function
-
-    ' Course, class, bank account, salesperson and student for an enrolment: their codes in that order.
-    Private Shared Function Matricula() As String()
-        Dim s = Guid.NewGuid().ToString("N").Substring(0, 8)
-        Return Sql("INSERT INTO curso (CurDescricao) VALUES ('Curso " & s & "'); SET @c = LAST_INSERT_ID();" &
-            "INSERT INTO turma (CurCodigo, TurDescricao) VALUES (@c, 'Turma " & s & "'); SET @t = LAST_INSERT_ID();" &
-            "INSERT INTO banco (BcnDescricao) VALUES ('Banco " & s & "');" &
-            "INSERT INTO agencia (AgeDescricao, BcnCodigo) VALUES ('Ag', LAST_INSERT_ID());" &
-            "INSERT INTO contabanco (CbcDescricao, AgeCodigo, TcoCodigo) VALUES ('Conta', LAST_INSERT_ID(), 1); SET @k = LAST_INSERT_ID();" &
-            "INSERT INTO cadastro (AluNome, TcadCodigo) VALUES ('Vendedor " & s & "', 2); SET @v = LAST_INSERT_ID();" &
-            "INSERT INTO cadastro (AluNome, TcadCodigo) VALUES ('Aluno " & s & "', 1);" &
-            "SELECT CONCAT_WS(' ', @c, @t, @k, @v, LAST_INSERT_ID());").Split(" "c)
-    End Function
-
-    ' Enrols student m(4) through cadalututurma with the given value; returns the page.
-    Private Shared Function Matricular(ByVal m As String()) As Navegador
-        Dim n As New Navegador
-        n.Entrar()
-        n.Abrir("cadalututurma.aspx?alucodigo=" & m(4))
-        n.Enviar("btnIncluir")
-        n.Evento("lstCurDescricao", "", "lstCurDescricao", m(0))
-        n.Enviar("btnSalvar", "lstTurCodigo", m(1), "lstFunCodigo", m(3), "lstFpgCodigo", "1", "lstConta", m(2),
-                 "edtRecVlrTotalRecebido", "150,50", "edtRecDtVencimento", "10/02/2025")
-        Return n
-    End Function
-
     <Fact>
     Public Sub AlunoIncluirAlterarExcluir()
-        Dim n As New Navegador
+        Dim n As New Navegador, aluno = Unico("Aluno ")
         n.Entrar()
-        Dim aluno = Nome("Aluno"), codigo = NovoAluno(n, aluno)
-        Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
+        Dim codigo = NovoAluno(n, aluno)
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtAluRG", "333")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
@@ -84,30 +23,32 @@ Public Class PessoasTests
         n.Entrar()
         n.Abrir("cadaluno.aspx")
         n.Enviar("btnIncluir")
-        Dim aluno = Nome("Aluno")
+        Dim aluno = Unico("Aluno ")
         n.Enviar("btnSalvar", "edtAluNome", aluno, "edtAluDataNasc", "03/05/2001", "edtAluCPF", "111")
         Assert.Contains("Atenção! Verifique o(s) seguinte(s) campo(s): " & vbLf & "RG do Aluno ou Responsável " & vbLf, n.Alertas())
-        Assert.Equal("0", Sql("SELECT COUNT(*) FROM cadastro WHERE AluNome = '" & aluno & "'"))
+        n.Abrir("cadaluno.aspx")
+        n.Enviar("btnPesquisar")
+        n.Enviar("btnLocalizar", "edtPesqCliNome", aluno)
+        Assert.Equal("", Linha(n, aluno))
     End Sub
 
     <Fact>
     Public Sub AlunoPesquisarPorNomeCursoETurma()
-        Dim m = Matricula(), n = Matricular(m)
-        Dim aluno = Sql("SELECT AluNome FROM cadastro WHERE AluCodigo = " & m(4))
+        Dim n As New Navegador, m = Matricular(n)
         n.Abrir("cadaluno.aspx")
         n.Enviar("btnPesquisar")
         n.Evento("lstCurso", "", "lstCurso", m(0))
-        n.Enviar("btnLocalizar", "edtPesqCliNome", aluno.Substring(6), "lstturma", m(1))
-        Escolher(n, aluno)
+        n.Enviar("btnLocalizar", "edtPesqCliNome", m(5), "lstturma", m(1))
+        Clicar(n, "Aluno " & m(5))
         Assert.Equal(m(4), Rotulo(n, "lblAluCodigo"))
-        Assert.Equal(aluno, n.Valor("edtAluNome"))
+        Assert.Equal("Aluno " & m(5), n.Valor("edtAluNome"))
     End Sub
 
     <Fact>
     Public Sub AlunoBotoesLevamOCodigo()
         Dim n As New Navegador
         n.Entrar()
-        Dim codigo = NovoAluno(n, Nome("Aluno"))
+        Dim codigo = NovoAluno(n, Unico("Aluno "))
         For Each par In {({"btnEndereco", "cadEnderecoAluno.aspx", "LBLALUCODIGO"}), ({"btnMatricula", "cadalututurma.aspx", "lblalucodigo"}),
                          ({"btnPagamento", "cadrecboleto.aspx", "lblalucodigo"}), ({"btnDigitalizar", "caddigialuno.aspx", "LBLALUCODIGO"})}
             n.Abrir("cadaluno.aspx?aluCodigo=" & codigo)
@@ -121,17 +62,17 @@ Public Class PessoasTests
     Public Sub EnderecoAlunoIncluirAlterarExcluir()
         Dim n As New Navegador
         n.Entrar()
-        Dim codigo = NovoAluno(n, Nome("Aluno")), rua = Nome("Rua")
+        Dim codigo = NovoAluno(n, Unico("Aluno ")), rua = Unico("Rua ")
         n.Abrir("cadEnderecoAluno.aspx?alucodigo=" & codigo)
         n.Enviar("btnIncluir")
         n.Enviar("btnSalvar", "edtEndCEP", "01000-000", "edtEndRua", rua, "edtEndCidade", "São Paulo")
         Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
-        Escolher(n, rua)
+        Clicar(n, rua)
         Assert.Equal("São Paulo", n.Valor("edtEndCidade"))
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtEndRua", rua & " B")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
-        Escolher(n, rua & " B")
+        Clicar(n, rua & " B")
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain(rua, n.Html)
@@ -139,32 +80,35 @@ Public Class PessoasTests
 
     <Fact>
     Public Sub MatriculaComCobrancaAlterarExcluir()
-        Dim m = Matricula(), n = Matricular(m)
+        Dim n As New Navegador, m = Matricular(n)
         Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
         Assert.Matches("<td>Turma [^<]*</td><td>150,50</td><td>10/02/2025</td><td>N</td>", n.Html)
-        Escolher(n, "150,50")
+        Clicar(n, "150,50")
         Assert.Equal(m(1), n.Valor("lstTurCodigo"))
         Assert.Equal(m(2), n.Valor("lstConta"))
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtRecVlrTotalRecebido", "200,00")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
-        Escolher(n, "200,00")
+        Clicar(n, "200,00")
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain("200,00", n.Html)
-        Assert.Equal("0 0", Sql("SELECT CONCAT(COUNT(*), ' ', (SELECT COUNT(*) FROM movimento m JOIN areceber r USING (MovCodigo) WHERE m.FunCodigo = " & m(3) & ")) FROM alunoturma WHERE AluCodigo = " & m(4)))
+        Assert.Equal("", Linha(n, "Turma " & m(5)))
+        n.Abrir("CadAReceber.aspx")
+        Pesquisar(n, m(2))
+        Assert.Equal("", Linha(n, "10/02/2025"))
     End Sub
 
     <Fact>
     Public Sub CobrancaAlterarERegistrarPagamento()
-        Dim m = Matricula(), n = Matricular(m)
+        Dim n As New Navegador, m = Matricular(n)
         n.Enviar("btnPagamento")
-        Escolher(n, "150,50")
+        Clicar(n, "150,50")
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "lblpgtefetuado", "S", "lbldtpag", "11/02/2025", "edtRecVlrTotalRecebido", "160,00")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Matches("<td>160,00</td><td>10/02/2025</td><td>S</td>", n.Html)
-        Escolher(n, "160,00")
+        Clicar(n, "160,00")
         Assert.Equal("11/02/2025", n.Valor("lbldtpag"))
         Assert.Contains("Pagamento já efetuado.", n.Html)
     End Sub
@@ -188,18 +132,15 @@ Public Class PessoasTests
     Public Sub FuncionarioIncluirAlterarExcluir()
         Dim n As New Navegador
         n.Entrar()
-        n.Abrir("CadFuncionario.aspx")
-        n.Enviar("btnIncluir")
-        Dim func = Nome("Func")
-        n.Enviar("btnSalvar", "edtAluNome", func, "edtFunFuncao", "Vendedor", "edtFunDataAdmissao", "02/03/2024")
-        Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
-        Escolher(n, func)
+        Dim func = Unico("Func ")
+        Incluir(n, "CadFuncionario.aspx", "edtAluNome", func, "edtFunFuncao", "Vendedor", "edtFunDataAdmissao", "02/03/2024")
+        Clicar(n, func)
         Assert.Equal("02/03/2024", n.Valor("edtFunDataAdmissao"))
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtFunFuncao", "Gerente")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Matches(Regex.Escape(func) & "</td><td>[^<]*</td><td>Gerente<", n.Html)
-        Escolher(n, func)
+        Clicar(n, func)
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain(func, n.Html)
@@ -209,22 +150,18 @@ Public Class PessoasTests
     Public Sub EnderecoFuncionarioIncluirAlterarExcluir()
         Dim n As New Navegador
         n.Entrar()
-        n.Abrir("CadFuncionario.aspx")
-        n.Enviar("btnIncluir")
-        Dim func = Nome("Func"), rua = Nome("Rua")
-        n.Enviar("btnSalvar", "edtAluNome", func)
-        Dim codigo = Rotulo(n, "lblalucodigo")
+        Dim codigo = NovoFuncionario(n), rua = Unico("Rua ")
         n.Enviar("btnEndereco")
         Assert.Equal(codigo, Rotulo(n, "LBLALUCODIGO"))
         n.Enviar("btnIncluir")
         n.Enviar("btnSalvar", "edtEndCEP", "02000-000", "edtEndRua", rua)
         Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
-        Escolher(n, rua)
+        Clicar(n, rua)
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtEndCidade", "Campinas")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Contains("<td>Campinas</td>", n.Html)
-        Escolher(n, rua)
+        Clicar(n, rua)
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain(rua, n.Html)

@@ -1,45 +1,15 @@
 ' Plano de contas (PlanoConta.aspx), its items (planoconta_item.aspx) and the two pages without database work.
 Public Class PlanoContaTests
-    ' Rows of other areas (bank account, employee) go straight into MariaDB; returns the first value printed.
-    Private Shared Function Sql(ByVal texto As String) As String
-        Dim info As New Diagnostics.ProcessStartInfo("mariadb") With {.RedirectStandardOutput = True}
-        For Each a In {"-S", "/tmp/daldalin/mysqld.sock", "daldalin", "-N", "-e", texto}
-            info.ArgumentList.Add(a)
-        Next
-        Using p = Diagnostics.Process.Start(info)
-            Dim saida = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return saida.Trim()
-        End Using
-    End Function
-
-    Private Shared Function Nome() As String
-        Return "Plano " & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function Texto(ByVal n As Navegador, ByVal id As String) As String
-        Return Regex.Match(n.Html, "id=""" & id & """[^>]*>([^<]*)<").Groups(1).Value
-    End Function
-
-    ' Clicks the grid row link whose text is given.
-    Private Shared Sub Linha(ByVal n As Navegador, ByVal textoLinha As String)
-        n.Evento(Regex.Match(n.Html, "__doPostBack\(&#39;([^&]+)&#39;[^>]*>" & Regex.Escape(textoLinha) & "<").Groups(1).Value)
-    End Sub
-
     ' Signs in and includes a plan of the year 2031 on a new account; returns its code.
     Private Shared Function NovoPlano(ByVal n As Navegador, ByVal descricao As String) As String
-        Dim conta = Sql("INSERT INTO banco (BcnDescricao) VALUES ('Banco T'); INSERT INTO agencia (AgeDescricao, BcnCodigo) VALUES ('Ag', LAST_INSERT_ID()); INSERT INTO contabanco (CbcDescricao, AgeCodigo, TcoCodigo) VALUES ('" & descricao & "', LAST_INSERT_ID(), 1); SELECT LAST_INSERT_ID();")
         n.Entrar()
-        n.Abrir("PlanoConta.aspx")
-        n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtDescricao", descricao, "lstconta", conta, "lsttipomovimento", "2", "edtdiavencimenento", "10", "edtanovigencia", "2031", "lstmesini", "3", "edtObservacoes", "Obs")
-        Return Texto(n, "lblPlcCodigo")
+        Incluir(n, "PlanoConta.aspx", "edtDescricao", descricao, "lstconta", NovaConta(n, Unico()), "lsttipomovimento", "2", "edtdiavencimenento", "10", "edtanovigencia", "2031", "lstmesini", "3", "edtObservacoes", "Obs")
+        Return Rotulo(n, "lblPlcCodigo")
     End Function
 
     ' Includes an item (value 150,50) on a new plan and opens the items page again; returns the plan code.
     Private Shared Function NovoItem(ByVal n As Navegador) As String
-        Dim plano = NovoPlano(n, Nome())
-        Dim funcionario = Sql("INSERT INTO cadastro (TcadCodigo, AluNome) VALUES (2, 'Func T'); SELECT LAST_INSERT_ID();")
+        Dim plano = NovoPlano(n, Unico("Plano ")), funcionario = NovoFuncionario(n)
         n.Abrir("planoconta_item.aspx?plcCodigo=" & plano)
         n.Enviar("btnIncluir")
         n.Evento("lstClsDescricao", "", "lstClsDescricao", "1")
@@ -52,7 +22,7 @@ Public Class PlanoContaTests
     <Fact>
     Public Sub IncluirPlano()
         Dim n As New Navegador
-        Dim codigo = NovoPlano(n, Nome())
+        Dim codigo = NovoPlano(n, Unico("Plano "))
         Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
         Assert.Matches("^[0-9]+$", codigo)
         Assert.False(n.Desabilitado("BtnItens"))
@@ -60,19 +30,19 @@ Public Class PlanoContaTests
 
     <Fact>
     Public Sub PesquisarPlanoEAbrirDaGrade()
-        Dim n As New Navegador, descricao = Nome()
+        Dim n As New Navegador, descricao = Unico("Plano ")
         Dim codigo = NovoPlano(n, descricao)
         n.Enviar("btnPesquisar")
         n.Enviar("Button1", "edtPesNomePlanoConta", descricao, "edtpesano", "2031", "lstpestipomovimento", "2")
-        Linha(n, descricao)
-        Assert.Equal(codigo, Texto(n, "lblPlcCodigo"))
+        Clicar(n, descricao)
+        Assert.Equal(codigo, Rotulo(n, "lblPlcCodigo"))
         Assert.Equal(descricao, n.Valor("edtDescricao"))
         Assert.Equal("3", n.Valor("lstmesini"))
     End Sub
 
     <Fact>
     Public Sub AbrirPlanoPeloCodigo()
-        Dim n As New Navegador, descricao = Nome()
+        Dim n As New Navegador, descricao = Unico("Plano ")
         Dim codigo = NovoPlano(n, descricao)
         n.Abrir("PlanoConta.aspx?PLCCodigo=" & codigo)
         Assert.Equal(descricao, n.Valor("edtDescricao"))
@@ -83,7 +53,7 @@ Public Class PlanoContaTests
     <Fact>
     Public Sub AlterarPlano()
         Dim n As New Navegador
-        Dim codigo = NovoPlano(n, Nome())
+        Dim codigo = NovoPlano(n, Unico("Plano "))
         n.Abrir("PlanoConta.aspx?PLCCodigo=" & codigo)
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtDescricao", "Alterado " & codigo)
@@ -95,7 +65,7 @@ Public Class PlanoContaTests
     <Fact>
     Public Sub ExcluirPlano()
         Dim n As New Navegador
-        Dim codigo = NovoPlano(n, Nome())
+        Dim codigo = NovoPlano(n, Unico("Plano "))
         n.Abrir("PlanoConta.aspx?PLCCodigo=" & codigo)
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
@@ -106,28 +76,31 @@ Public Class PlanoContaTests
     <Fact>
     Public Sub ItensDoPlano()
         Dim n As New Navegador
-        Dim codigo = NovoPlano(n, Nome())
+        Dim codigo = NovoPlano(n, Unico("Plano "))
         n.Enviar("BtnItens")
         Assert.EndsWith("planoconta_item.aspx", n.Url.AbsolutePath)
-        Assert.Equal(codigo, Texto(n, "lblplccodigo"))
+        Assert.Equal(codigo, Rotulo(n, "lblplccodigo"))
     End Sub
 
     <Fact>
     Public Sub PlanoSemDescricaoNaoGrava()
-        Dim n As New Navegador, obs = Nome()
+        Dim n As New Navegador, ano = (2100 + Random.Shared.Next(7900)).ToString()
         n.Entrar()
         n.Abrir("PlanoConta.aspx")
         n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtanovigencia", "2031", "edtObservacoes", obs)
+        n.Enviar("btnSalvar", "edtanovigencia", ano, "edtObservacoes", "Obs")
         Assert.Contains("Atenção! Verifique o(s) seguinte(s) campo(s): " & vbLf & "Descricao / Nome do Plano de contas" & vbLf & "Conta" & vbLf, n.Alertas())
-        Assert.Equal("0", Sql("SELECT COUNT(*) FROM planoconta WHERE PlcObservacoes = '" & obs & "'"))
+        n.Abrir("PlanoConta.aspx")
+        n.Enviar("btnPesquisar")
+        n.Enviar("Button1", "edtpesano", ano)
+        Assert.DoesNotContain("<td>" & ano & "</td>", n.Html)
     End Sub
 
     <Fact>
     Public Sub IncluirEAbrirItem()
         Dim n As New Navegador
         NovoItem(n)
-        Linha(n, "Taxa de Matrícula")
+        Clicar(n, "Taxa de Matrícula")
         Assert.Equal("150,5000", n.Valor("edtVlrTotal"))
         Assert.Equal("2", n.Valor("lstFpgCodigo"))
         Assert.True(n.Desabilitado("edtVlrTotal"))
@@ -137,7 +110,7 @@ Public Class PlanoContaTests
     Public Sub AlterarItem()
         Dim n As New Navegador
         NovoItem(n)
-        Linha(n, "Taxa de Matrícula")
+        Clicar(n, "Taxa de Matrícula")
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtVlrTotal", "200,25")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
@@ -149,7 +122,7 @@ Public Class PlanoContaTests
     Public Sub ExcluirItem()
         Dim n As New Navegador
         NovoItem(n)
-        Linha(n, "Taxa de Matrícula")
+        Clicar(n, "Taxa de Matrícula")
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain("Taxa de Matrícula<", n.Html)
