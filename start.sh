@@ -38,6 +38,7 @@ site() {
   server {
     listen 127.0.0.1:$1;
     root $2;
+    charset utf-8;
 $(for f in "$2"/*.aspx; do n=${f##*/}; echo "    rewrite (?i)^/${n%.aspx}\\.aspx\$ /$n last;"; done)
     location = / { return 302 /$3; }
     location / {
