@@ -322,7 +322,7 @@ Public Class CadTurma
         lstCurCodigo.Enabled = True
         edtTurDescricao.Enabled = True
         rdbTurFlagSituacao.Enabled = True
-        lstTurPeriodo.Enabled = False
+        lstTurPeriodo.Enabled = True
     End Sub
 
     Sub LimpaTela()
