@@ -29,10 +29,8 @@ echo $! > "$RUN/sqlserver.pid"
 # Each web root behind fastcgi-mono-server4, nginx in front; nginx sends every spelling of a page name to its file.
 nohup fastcgi-mono-server4 /applications=/:"$ROOT/001_DaldaLin/src/" /socket=tcp:127.0.0.1:9000 >"$RUN/daldalin.log" 2>&1 &
 echo $! > "$RUN/daldalin.pid"
-if [ -f "$ROOT/002_RenvoDex/src/bin/RenvoDex.dll" ]; then
-  nohup fastcgi-mono-server4 /applications=/:"$ROOT/002_RenvoDex/src/" /socket=tcp:127.0.0.1:9001 >"$RUN/renvodex.log" 2>&1 &
-  echo $! > "$RUN/renvodex.pid"
-fi
+nohup fastcgi-mono-server4 /applications=/:"$ROOT/002_RenvoDex/src/" /socket=tcp:127.0.0.1:9001 >"$RUN/renvodex.log" 2>&1 &
+echo $! > "$RUN/renvodex.pid"
 site() {
   cat <<CONF
   server {
@@ -66,5 +64,5 @@ nginx -c "$RUN/nginx.conf" -p "$RUN"
 
 for i in $(seq 120); do curl -sf -o /dev/null http://127.0.0.1:8080/Login.aspx && break; sleep 1; done
 echo "DaldaLin: http://127.0.0.1:8080/ (login ADMIN / ADMIN)"
-[ -f "$RUN/renvodex.pid" ] && echo "RenvoDex: http://127.0.0.1:8081/"
+echo "RenvoDex: http://127.0.0.1:8081/"
 exit 0
