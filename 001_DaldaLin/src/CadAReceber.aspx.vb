@@ -645,7 +645,7 @@ Public Class CadAReceber
         lstPesConta.SelectedValue = 0
     End Sub
 
-    Private Sub lstPesClassificacao_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lstPesClassificacao_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstPesClassificacao.SelectedIndexChanged
 
         If Not (lstPesClassificacao.SelectedValue = 0) And Not (lstPesClassificacao.SelectedValue = "") Then
 

@@ -425,7 +425,7 @@ Public Class CadAcesso
         RotinasDll.ShowList("select percodigo,perdescricao from sgperfil order by perdescricao", "Banco", lstperfil, "perdescricao", "percodigo")
 
         'Preenxe List Box 'TODOS' nos Perfis
-        lstperfil.Items.Add("TODOS")
+        lstperfil.Items.Add(New ListItem("TODOS", ""))
 
         'Seleciona 'GESTOR' como Default na lista
         RotinasDll.SelecionarList(lstperfil, "GESTOR", "text")

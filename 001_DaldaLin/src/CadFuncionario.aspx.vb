@@ -449,7 +449,6 @@ Public Class CadFuncionario
     '   +----------------------------------------------------------------------------+
     Sub MOSTRADADOS()
         If RTrim(lblalucodigo.Text) <> "" And RTrim(lblalucodigo.Text) <> "0" Then
-            If RTrim(lblFunCodigo.Text) <> "" And RTrim(lblFunCodigo.Text) <> "0" Then
 
                 '----------------------------------------------------------------------------------------------------------
                 ' TABELA E USO : Aluno
@@ -458,7 +457,7 @@ Public Class CadFuncionario
 
                 RotinasDll.ExecSql("banco", "StpWebMostraFuncionario", "StoredProcedure")
                 RotinasDll.AddValue("@AluCodigo", lblalucodigo.Text, SqlDbType.Int)
-                RotinasDll.AddValue("@FunCodigo", lblFunCodigo.Text, SqlDbType.Int)
+                RotinasDll.AddValue("@FunCodigo", Validacao.nulo(lblFunCodigo.Text, 0), SqlDbType.Int)
 
                 Try
                     RotinasDll.Comando.Connection.Open()
@@ -504,7 +503,6 @@ Public Class CadFuncionario
                     Me.ClientScripts.ClientAlert("ERRO EXIBIÇÃO : " & ex.Message)
                 End Try
                 RotinasDll.Comando.Connection.Close()
-            End If
         End If
     End Sub
     '   +----------------------------------------------------------------------------+

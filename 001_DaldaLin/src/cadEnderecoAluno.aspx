@@ -3,7 +3,7 @@
 <head><title>Endereços do Aluno</title></head>
 <body>
 <form id="Form1" runat="server">
-  <h3>Endereços do Aluno <asp:Label ID="LBLALUCODIGO" runat="server" /></h3>
+  <h3>Endereços do Aluno <asp:Label ID="LBLALUCODIGO" runat="server" Text="0" /></h3>
   <asp:Button ID="btnIncluir" runat="server" Text="Incluir" OnClick="btnIncluirClick" />
   <asp:Button ID="btnAlterar" runat="server" Text="Alterar" OnClick="btnAlterarClick" />
   <asp:Button ID="btnExcluir" runat="server" Text="Excluir" OnClick="btnExcluirClick" />

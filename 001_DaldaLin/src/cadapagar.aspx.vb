@@ -616,7 +616,7 @@ Public Class CadAPagar
         lstPesConta.SelectedValue = 0
 
     End Sub
-    Private Sub lstPesClassificacao_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstPesClassificacao_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstPesClassificacao.SelectedIndexChanged
 
         If Not lstPesClassificacao.SelectedValue = 0 And Not lstPesClassificacao.SelectedValue = "" Then
             RotinasDll.ShowList("SELECT ticcodigo , ticdescricao FROM descricaotitulo where clscodigo=" & CInt(Validacao.nulo(lstPesClassificacao.SelectedValue, 0)) & " ORDER BY ticdescricao", "banco", lstPesDescricao, "ticDescricao", "ticcodigo") 'conecta com o banco

@@ -102,6 +102,12 @@ Public Class AcessoTests
         EditarTela(n, codigo, "cadacessousuario", "TFTFT")
         Assert.Equal("TFTFT", Flags(n, "cadacessousuario"))
         Assert.Equal("TTTTT", Flags(n, "cadacessoperfil"))
+        n.Abrir("CadAcesso.aspx")
+        n.Evento("lstperfil", "", "lstperfil", "")
+        n.Evento("chkIncluirTelas", "", "chkIncluirTelas", "on")
+        n.Enviar("btnSalvar")
+        Assert.Contains("Perfil TODOS não permitido!", n.Alertas())
+        Assert.Equal("", Flags(n, "cadacessoperfil"))
     End Sub
 
     <Fact>

@@ -1,3 +1,6 @@
+' The list pages rebind their grid on each postback, so a test's click must not meet another test's new rows.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Test data made through the register pages, as a user makes it, and the look-ups of grids and labels the
 ' tests share. The Navegador given is signed in, except where said.
 Public Module Dados

@@ -18,6 +18,17 @@ Public Class FinanceiroTests
         Assert.Matches("10/03/2031.*150,50.*>N<", Linha(n, t(0)))
         n.Enviar("Button1", "lstPesConta", t(1), "lsttipovalor", "<", "edtPEsValor", "100")
         Assert.Equal("", Linha(n, t(0)))
+        Dim outra = Unico("Titulo ")
+        Incluir(n, "CadDescricaoTitulo.aspx", "edtTicDescricao", outra, "lstClsCodigo", "1")
+        Dim codigoOutra = Codigo(n, outra)
+        n.Abrir(pagina)
+        n.Enviar("btnPesquisar")
+        n.Evento("lstPesClassificacao", "", "lstPesClassificacao", "1")
+        Assert.Matches("(?s)id=""lstPesDescricao"">(?:(?!</select>).)*value=""" & codigoOutra & """>" & outra & "<", n.Html)
+        n.Enviar("Button1", "lstPesConta", t(1), "lstPesDescricao", "1")
+        Assert.Matches("10/03/2031.*150,50.*>N<", Linha(n, t(0)))
+        n.Enviar("Button1", "lstPesConta", t(1), "lstPesDescricao", codigoOutra)
+        Assert.Equal("", Linha(n, t(0)))
     End Sub
 
     <Theory, InlineData("CadAReceber.aspx"), InlineData("cadapagar.aspx")>

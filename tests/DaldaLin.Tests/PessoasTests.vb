@@ -147,6 +147,41 @@ Public Class PessoasTests
     End Sub
 
     <Fact>
+    Public Sub FuncionarioAbertoPeloEndereco()
+        Dim n As New Navegador
+        n.Entrar()
+        Dim tipo = Unico("Tipo "), func = Unico("Func ")
+        Incluir(n, "CadTipoFuncionario.aspx", "edtTFuDescricao", tipo)
+        Dim codigoTipo = Codigo(n, tipo)
+        Incluir(n, "CadFuncionario.aspx", "edtAluNome", func, "lstTFuCodigo", codigoTipo, "edtFunFuncao", "Vendedor")
+        n.Enviar("btnEndereco")
+        n.Enviar("btnFuncionario")
+        Assert.Equal(func, n.Valor("edtAluNome"))
+        Assert.Equal("Vendedor", n.Valor("edtFunFuncao"))
+        Assert.Equal(codigoTipo, n.Valor("lstTFuCodigo"))
+        n.Enviar("btnAlterar")
+        n.Enviar("btnSalvar", "edtFunFuncao", "Gerente")
+        Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
+        Assert.Matches(Regex.Escape(func) & "</td><td>" & tipo & "</td><td>Gerente<", n.Html)
+    End Sub
+
+    ' cadfuncionariomenu.aspx's Endereço button posts to the employee-address page with no code, and
+    ' caddigialuno.aspx's sends an empty one.
+    <Fact>
+    Public Sub EnderecoSemCodigoAbreVazio()
+        Dim n As New Navegador
+        n.Entrar()
+        n.Abrir("cadFuncionarioEndereco.aspx")
+        Assert.Empty(n.Alertas())
+        Assert.Contains("id=""DgPesquisa""", n.Html)
+        n.Abrir("caddigialuno.aspx")
+        n.Enviar("btnEndereco")
+        Assert.Equal("/cadEnderecoAluno.aspx?alucodigo=", n.Url.PathAndQuery)
+        Assert.Empty(n.Alertas())
+        Assert.Contains("id=""DgPesquisa""", n.Html)
+    End Sub
+
+    <Fact>
     Public Sub EnderecoFuncionarioIncluirAlterarExcluir()
         Dim n As New Navegador
         n.Entrar()
