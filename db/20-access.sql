@@ -28,10 +28,10 @@ BEGIN
   DELETE FROM sgperfil WHERE PerCodigo = vPer;
 END //
 
--- Grid cells 1-4: login, name, password, profile description (CadAcessoUsuario.aspx.vb:297-301).
+-- Grid cells 1-4: login, name, an empty hidden cell, profile description (CadAcessoUsuario.aspx.vb:297-301).
 CREATE OR REPLACE PROCEDURE stpWebMostraSgUsuario()
 BEGIN
-  SELECT u.UsuLogin, u.UsuNome, u.UsuSenha, COALESCE(p.PerDescricao, '') AS PerDescricao
+  SELECT u.UsuLogin, u.UsuNome, COALESCE(p.PerDescricao, '') AS PerDescricao
     FROM sgusuario u LEFT JOIN sgperfil p ON p.PerCodigo = u.PerCodigo ORDER BY u.UsuLogin;
 END //
 
@@ -42,7 +42,8 @@ BEGIN
     INSERT INTO sgusuario (UsuLogin, UsuNome, UsuSenha, PerCodigo)
     VALUES (vLogin, TRIM(COALESCE(@UsuNome, '')), TRIM(COALESCE(@UsuSenha, '')), TRIM(COALESCE(@PerCodigo, '')));
   ELSE
-    UPDATE sgusuario SET UsuNome = TRIM(COALESCE(@UsuNome, '')), UsuSenha = TRIM(COALESCE(@UsuSenha, '')),
+    UPDATE sgusuario SET UsuNome = TRIM(COALESCE(@UsuNome, '')),
+           UsuSenha = IF(TRIM(COALESCE(@UsuSenha, '')) = '', UsuSenha, TRIM(@UsuSenha)),
            PerCodigo = TRIM(COALESCE(@PerCodigo, ''))
      WHERE UsuLogin = vLogin;
   END IF;

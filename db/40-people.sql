@@ -118,8 +118,8 @@ BEGIN
   DELETE FROM cadastro WHERE AluCodigo = @AluCodigo;
 END //
 
--- Addresses of a person (student or employee, by AluCodigo). The pages never show the stored type again, so a
--- change that sends the placeholder 0 keeps the stored type.
+-- Addresses of a person (student or employee, by AluCodigo). A change that sends the placeholder 0 keeps the
+-- stored type.
 CREATE OR REPLACE PROCEDURE stpWebGravaEnderecoAluno()
 BEGIN
   IF @FlagIncAtu = 'I' THEN

@@ -258,22 +258,24 @@ Public Class CadAReceber
         lblstatus.Text = ""
         edtflagincatu.Value = ""
         botoesCadastro()
-        ExcluiRegistro()
-        PopulaList()
-        LimpaTela()
-        DESABILITACAMPOS()
-        DesabilitaBotoes()
+        If ExcluiRegistro() Then
+            PopulaList()
+            LimpaTela()
+            DESABILITACAMPOS()
+            DesabilitaBotoes()
+        End If
 
     End Sub
 
     Sub btnSalvarClick(ByVal obj As Object, ByVal e As System.EventArgs)
         validacampos()
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            botoesCadastro()
-            DESABILITACAMPOS()
-            BotoesMostrar()
-            HabilitaBotoes()
+            If GravaRegistro() Then
+                botoesCadastro()
+                DESABILITACAMPOS()
+                BotoesMostrar()
+                HabilitaBotoes()
+            End If
         End If
     End Sub
 
@@ -323,7 +325,7 @@ Public Class CadAReceber
 
     End Sub
 
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         '------------ grava os campos ----------------     
         RotinasDll.ExecSql("BANCO", "StpWebGravaMovimentoAReceber", "StoredProcedure")
         RotinasDll.AddValue("@MOvCodigo", Validacao.nulo(RTrim(edtMovCodigo.Value), 0), SqlDbType.Int)
@@ -361,6 +363,7 @@ Public Class CadAReceber
                     lblreccodigo.Text = dr("Codigo")
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -369,9 +372,9 @@ Public Class CadAReceber
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
         If ((Not RTrim(lstTicDescricao.SelectedValue) = "") And (RTrim(Not lstTicDescricao.SelectedValue = "0"))) Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiContaaPagar", "StoredProcedure")
@@ -382,6 +385,7 @@ Public Class CadAReceber
                 RotinasDll.Comando.ExecuteReader()
 
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
 
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
@@ -399,7 +403,7 @@ Public Class CadAReceber
             ClientScripts.ClientAlert("Boleto não selecionado!")
 
         End If
-    End Sub
+    End Function
 
     '------------------- FIM BOTOES MODALIDADE ------------------------
     Sub PopulaList()

@@ -303,13 +303,14 @@ Public Class CadAcesso
 
         ValidaCampos()
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            BotoesErro()
-            LimpaTela()
-            webforms.EnabledFields(Me)
-            HabilitaBotoes()
-            dgConsulta.Enabled = True
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                BotoesErro()
+                LimpaTela()
+                webforms.EnabledFields(Me)
+                HabilitaBotoes()
+                dgConsulta.Enabled = True
+            End If
         End If
     End Sub
 
@@ -339,19 +340,19 @@ Public Class CadAcesso
 
     End Sub
 
-    Public Sub GravaRegistro()
+    Public Function GravaRegistro() As Boolean
 
         'Valida Perfil Marcado em Incluir Tela
         If chkIncluirTelas.Checked = True Then
             If lstperfil.SelectedItem.Value = "" Then
                 ClientScripts.ClientAlert("Perfil TODOS não permitido!")
-                Exit Sub
+                Exit Function
             End If
         End If
 
 
         RotinasDll.ExecSql("Banco", "stpWebGravaSgAcesso", "StoredProcedure")
-        RotinasDll.AddValue("@FlagIncAtu", "A", SqlDbType.Char)
+        RotinasDll.AddValue("@FlagIncAtu", IIf(edtFlagIncAtu.Value = "I", "I", "A"), SqlDbType.Char)
 
         'coloquei o RTim nos campos, pois no Banco estao como Char() o que completa o restante com espacos.
 
@@ -373,13 +374,14 @@ Public Class CadAcesso
             Else
                 ClientScripts.ClientAlert("Alteração realizada com sucesso!")
             End If
+            GravaRegistro = True
 
         Catch Excecao As Exception
             ClientScripts.ClientAlert(Excecao.Message())
         End Try
 
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
     Public Sub ExcluiRegistro()
 
@@ -396,7 +398,7 @@ Public Class CadAcesso
             RotinasDll.Comando.Connection.Open()
             dr = RotinasDll.Comando.ExecuteReader()
 
-            If dr.FieldCount <> 0 Then
+            If dr.HasRows Then
                 dgConsulta.DataSource = dr
                 dgConsulta.DataBind()
                 dgConsulta.Visible = True

@@ -176,23 +176,25 @@ Public Class CadAcessoPerfil
         ' botoesCadastro must run before ExcluiRegistro, because a failed delete calls BotoesErro
         ' there and reversing the order would overwrite that error state.
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()   'ATUALIZA O DBGRID
-        LimpaTela()
-        DesabilitaCampos()
-        HabilitaBotoes()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()   'ATUALIZA O DBGRID
+            LimpaTela()
+            DesabilitaCampos()
+            HabilitaBotoes()
+        End If
     End Sub
     Sub btnSalvarClick(ByVal obj As System.Object, ByVal e As System.EventArgs)
         ValidaCampos()
         ' A Result of -1 skips the save and leaves the page in insert or edit mode.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            LimpaTela()
-            CarregaDbgrid()  'ATUALIZA O DBGRID
-            botoesCadastro()
-            DesabilitaCampos()
-            HabilitaBotoes()
-            dgConsulta.Enabled = True
+            If GravaRegistro() Then
+                LimpaTela()
+                CarregaDbgrid()  'ATUALIZA O DBGRID
+                botoesCadastro()
+                DesabilitaCampos()
+                HabilitaBotoes()
+                dgConsulta.Enabled = True
+            End If
         End If
     End Sub
     Sub btnPesquisarClick(ByVal obj As System.Object, ByVal e As System.EventArgs)
@@ -202,10 +204,10 @@ Public Class CadAcessoPerfil
         ' Any value other than "I" is treated as cancelling an edit.
         If edtFlagIncAtu.Value = "I" Then 'IF É INCLUSÃO
             LimpaTela()
-            BotoesMostrar()
+            botoesCadastro()
         Else
             MostraDados()
-            botoesCadastro()
+            BotoesMostrar()
         End If
         webforms.DisableFields(Me)
         HabilitaBotoes()
@@ -226,7 +228,7 @@ Public Class CadAcessoPerfil
 #End Region
 
 #Region "SESSÃO DE BANCO DE DADOS"
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("Banco", "stpWebGravaSgPerfil", "StoredProcedure")
         RotinasDll.AddValue("@FlagIncAtu", edtFlagIncAtu.Value, SqlDbType.Char)
         RotinasDll.AddValue("@PerCodigo", edtPerCodigo.Text, SqlDbType.Char)
@@ -243,6 +245,7 @@ Public Class CadAcessoPerfil
             Else
                 ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
             End If
+            GravaRegistro = True
         Catch ex As Exception
             ClientScripts.ClientAlert(ex.Message)
             botoesCadastro() 'DISABLE
@@ -252,8 +255,8 @@ Public Class CadAcessoPerfil
         If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
             RotinasDll.Comando.Connection.Close()
         End If
-    End Sub
-    Sub ExcluiRegistro()
+    End Function
+    Function ExcluiRegistro() As Boolean
         ' An empty code skips the stored procedure and only shows an alert.
         If edtPerCodigo.Text <> "" Then
             RotinasDll.ExecSql("Banco", "stpWebExcluiSgPerfil", "StoredProcedure")
@@ -262,6 +265,7 @@ Public Class CadAcessoPerfil
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert(ex.Message)
                 BotoesErro() 'DISABLE COM ERRO
@@ -272,7 +276,7 @@ Public Class CadAcessoPerfil
         If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
             RotinasDll.Comando.Connection.Close()
         End If
-    End Sub
+    End Function
     Sub CarregaDbgrid()
         ' A hidden grid is never queried, so deletes and saves refresh the list only while it is
         ' shown.

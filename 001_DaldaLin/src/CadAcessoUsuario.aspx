@@ -31,7 +31,7 @@
         <asp:ButtonColumn CommandName="Select" Text="Selecionar" />
         <asp:BoundColumn DataField="UsuLogin" HeaderText="Login" />
         <asp:BoundColumn DataField="UsuNome" HeaderText="Nome" />
-        <asp:BoundColumn DataField="UsuSenha" Visible="False" />
+        <asp:BoundColumn Visible="False" />
         <asp:BoundColumn DataField="PerDescricao" HeaderText="Perfil" />
       </Columns>
     </asp:DataGrid>

@@ -146,21 +146,23 @@ Public Class CadAcessoUsuario
         Me.edtUsuLogin.Enabled = False
     End Sub
     Sub btnExcluirClick(ByVal obj As Object, ByVal e As System.EventArgs)
-        ExcluiRegistro()
-        webforms.ClearFields(Me)
-        webforms.DisableFields(Me)
-        webforms.DisableDropDownlist(Me)
-        botoesCadastro()
-        ClientScripts.ClientAlert("Usuário Excluido do Sistema com Sucesso !!")
+        If ExcluiRegistro() Then
+            webforms.ClearFields(Me)
+            webforms.DisableFields(Me)
+            webforms.DisableDropDownlist(Me)
+            botoesCadastro()
+            ClientScripts.ClientAlert("Usuário Excluido do Sistema com Sucesso !!")
+        End If
     End Sub
     Sub btnSalvarClick(ByVal obj As Object, ByVal e As System.EventArgs)
         ValidaCampos()
         If Validacao.Result <> -1 Then
-            gravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            webforms.DisableFields(Me)
-            MenuSecundario_Liberado()
+            If gravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                webforms.DisableFields(Me)
+                MenuSecundario_Liberado()
+            End If
         End If
     End Sub
 
@@ -202,14 +204,16 @@ Public Class CadAcessoUsuario
         Catch ex As Exception
             ClientScripts.ClientAlert("Problema na validação do login")
             BotoesErro()
+            RotinasDll.Comando.Connection.Close()
         End Try
     End Sub
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("Banco", "stpWebGravaSgUsuario", "StoredProcedure")
         RotinasDll.AddValue("@FlagIncAtu", Me.edtFlagIncAtu.value, SqlDbType.Char)
         RotinasDll.AddValue("@UsuLogin", Me.edtUsuLogin.Text, SqlDbType.Char)
         RotinasDll.AddValue("@UsuNome", Me.edtUsuNome.Text, SqlDbType.Char)
         If edtNewSenha.Text = "" Then
+            ' edtususenha never carries the stored password to the browser: sent empty, the procedure keeps the stored one
             RotinasDll.AddValue("@UsuSenha", Me.edtususenha.Value, SqlDbType.Char)
         Else
             RotinasDll.AddValue("@UsuSenha", Me.edtNewSenha.Text, SqlDbType.Char)
@@ -226,6 +230,7 @@ Public Class CadAcessoUsuario
                 End If
                 ClientScripts.ClientAlert("Informações do Usuário Alteradas com sucesso!")
             End If
+            GravaRegistro = True
 
         Catch ex As Exception
             ClientScripts.ClientAlert(ex.Message)
@@ -234,14 +239,16 @@ Public Class CadAcessoUsuario
         If RotinasDll.Comando.Connection.State = 1 Then
             RotinasDll.Comando.Connection.Close()
         End If
-        LimpaTela()
-        CarregaDbgrid()
-        botoesCadastro()
-        webforms.DisableFields(Me)
-        MenuSecundario_Liberado()
-        Me.dgConsulta.Enabled = True
-    End Sub
-    Sub ExcluiRegistro()
+        If GravaRegistro Then
+            LimpaTela()
+            CarregaDbgrid()
+            botoesCadastro()
+            webforms.DisableFields(Me)
+            MenuSecundario_Liberado()
+            Me.dgConsulta.Enabled = True
+        End If
+    End Function
+    Function ExcluiRegistro() As Boolean
         If Me.edtUsuLogin.Text <> "" Then
             RotinasDll.ExecSql("Banco", "stpWebExcluiSgUsuario", "StoredProcedure")
             RotinasDll.AddValue("@UsuLogin", Me.edtUsuLogin.Text, SqlDbType.Char)
@@ -249,6 +256,7 @@ Public Class CadAcessoUsuario
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
 
             Catch ex As Exception
                 ClientScripts.ClientAlert(ex.Message)
@@ -265,7 +273,7 @@ Public Class CadAcessoUsuario
         LimpaTela()
         webforms.DisableFields(Me)
         MenuSecundario_Liberado()
-    End Sub
+    End Function
     Sub CarregaDbgrid()
         If Me.dgConsulta.Visible = True Then
             RotinasDll.ExecSql("Banco", "stpWebMostraSgUsuario", "StoredProcedure")
@@ -297,7 +305,6 @@ Public Class CadAcessoUsuario
         Me.edtvarusucodusuario.value = RTrim(e.Item.Cells(1).Text & " ")
         Me.edtUsuLogin.Text = RTrim(e.Item.Cells(1).Text & " ")
         Me.edtUsuNome.Text = RTrim(e.Item.Cells(2).Text & " ")
-        Me.edtususenha.value = RTrim(e.Item.Cells(3).Text & " ")
         webforms.SelectListValue(Me.lstPerCodigo, RTrim(e.Item.Cells(4).Text & " "), "text")
         BotoesMostrar()
     End Sub

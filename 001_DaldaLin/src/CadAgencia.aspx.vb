@@ -117,12 +117,12 @@ Public Class CadAgencia
     End Function
 
     ''' <summary>
-    ''' After a grid row is chosen, the user may start a new branch or edit the shown one.
+    ''' After a grid row is chosen, the user may start a new branch or edit or delete the shown one.
     ''' </summary>
     Public Function BotoesMostrar()
         btnIncluir.Enabled = True
         btnAlterar.Enabled = True
-        btnExcluir.Enabled = False
+        btnExcluir.Enabled = True
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
         btnPesquisar.Enabled = False
@@ -167,9 +167,10 @@ Public Class CadAgencia
         lblstatus.Text = ""
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
 
@@ -178,11 +179,12 @@ Public Class CadAgencia
         validacampos()
         ' The record is saved only when validation did not set Result to -1.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub
 
@@ -196,7 +198,7 @@ Public Class CadAgencia
         DESABILITACAMPOS()
     End Sub
 
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaAgencia", "StoredProcedure")
         RotinasDll.AddValue("@AgeCodigo", Validacao.nulo((RTrim(lblageCodigo.Text)), 0), SqlDbType.Int)
         RotinasDll.AddValue("@AgeDescricao", Validacao.nulo(edtAgeDescricao.Text, ""), SqlDbType.Char)
@@ -214,6 +216,7 @@ Public Class CadAgencia
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -223,9 +226,9 @@ Public Class CadAgencia
         ' This sits after the Try so the connection is closed whether or not the call raised an
         ' error.
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
         If (RTrim(lblageCodigo.Text) <> "") And RTrim((lblageCodigo.Text <> "0")) Then
             RotinasDll.ExecSql("banco", "stpWebExcluiBanco", "StoredProcedure")
             RotinasDll.AddValue("@AgeCodigo", lblageCodigo.Text, SqlDbType.Int)
@@ -233,6 +236,7 @@ Public Class CadAgencia
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch Exp As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & Exp.Message)
                 ' After a failed delete the details are reloaded so the form still shows the
@@ -243,7 +247,7 @@ Public Class CadAgencia
         Else
             ClientScripts.ClientAlert("Agência não selecionada!")
         End If
-    End Sub
+    End Function
 
     Sub PopulaList()
         RotinasDll.ShowList("SELECT BcnCodigo, BcnDescricao FROM Banco ORDER BY bcnDescricao", "banco", lstBcnCodigo, "bcnDescricao", "bcnCodigo")

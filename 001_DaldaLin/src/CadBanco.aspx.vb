@@ -106,12 +106,12 @@ Public Class CadBanco
 		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
 	End Function
 	''' <summary>
-	''' A row is selected: Include and Alter are enabled, and the rest are off.
+	''' A row is selected: Include, Alter and Delete are enabled, and the rest are off.
 	''' </summary>
 	Function BotoesMostrar()
 		DirectCast(btnIncluir, Web.UI.WebControls.WebControl).Enabled = True
 		DirectCast(btnAlterar, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = False
+		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = True
 		DirectCast(btnSalvar, Web.UI.WebControls.WebControl).Enabled = False
 		DirectCast(btnCancelar, Web.UI.WebControls.WebControl).Enabled = False
 		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
@@ -162,9 +162,10 @@ Public Class CadBanco
 		lblstatus.Text = ""
 		edtflagincatu.Text = ""
 		botoesCadastro()
-		ExcluiRegistro()
-		Call CarregaDbgrid()
-		LimpaTela()
+		If ExcluiRegistro() Then
+			Call CarregaDbgrid()
+			LimpaTela()
+		End If
 		DESABILITACAMPOS()
 
 
@@ -173,10 +174,11 @@ Public Class CadBanco
 		Call validacampos()
 		' A Result of -1 stops the save, and the buttons stay in their editing state.
 		If Validacao.Result <> -1 Then
-			Call GravaRegistro()
-			Call CarregaDbgrid()
-			Call botoesCadastro()
-			Call LimpaTela()
+			If GravaRegistro() Then
+				Call CarregaDbgrid()
+				Call botoesCadastro()
+				Call LimpaTela()
+			End If
 		End If
 	End Sub
 	Sub btnPesquisarClick(ByVal obj As Object, ByVal e As EventArgs)
@@ -192,7 +194,7 @@ Public Class CadBanco
 #End Region
 
 #Region "Acessa banco de dados"
-	Sub GravaRegistro()
+	Function GravaRegistro() As Boolean
 
 
 		RotinasDll.ExecSql("BANCO", "stpWebGravaBanco", "StoredProcedure")
@@ -214,6 +216,7 @@ Public Class CadBanco
                    Else
                        ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                    End If
+                   GravaRegistro = True
                Else
                    ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
                End If
@@ -224,8 +227,8 @@ Public Class CadBanco
 		End Try
 		RotinasDll.Comando.Connection.Close()
 
-	End Sub
-	Sub ExcluiRegistro()
+	End Function
+	Function ExcluiRegistro() As Boolean
 		If RTrim(lblBcnCodigo.Text) <> "" And RTrim(lblBcnCodigo.Text <> "0") Then
 			RotinasDll.ExecSql("banco", "stpWebExcluiBanco", "StoredProcedure")
                RotinasDll.AddValue("@BcnCodigo", lblBcnCodigo.Text, SqlDbType.Int)
@@ -234,6 +237,7 @@ Public Class CadBanco
 				RotinasDll.Comando.Connection.Open()
 				RotinasDll.Comando.ExecuteReader()
 				Me.ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+				ExcluiRegistro = True
 			Catch ex As Exception
 				Me.ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
 				' When the delete fails, the stored description is read back so the screen
@@ -244,7 +248,7 @@ Public Class CadBanco
 		Else
 			Me.ClientScripts.ClientAlert("Banco não selecionado!")
 		End If
-	End Sub
+	End Function
 	Public Sub CarregaDbgrid()
 		' The grid is filled only while it is visible.
 		If DgPesquisa.Visible = True Then

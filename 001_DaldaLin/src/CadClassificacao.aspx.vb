@@ -95,12 +95,12 @@ Public Class CadClassificacao
     End Function
 
     ''' <summary>
-    ''' A record is shown read-only, so it can be edited or a new one started.
+    ''' A record is shown read-only, so it can be edited or deleted or a new one started.
     ''' </summary>
     Public Function BotoesMostrar()
         btnIncluir.Enabled = True
         btnAlterar.Enabled = True
-        btnExcluir.Enabled = False
+        btnExcluir.Enabled = True
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
         btnPesquisar.Enabled = False
@@ -148,9 +148,10 @@ Public Class CadClassificacao
         edtflagincatu.Text = ""
         botoesCadastro()
         ' ExcluiRegistro reads lblClsCodigo, so LimpaTela must run after it.
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
 
@@ -160,11 +161,12 @@ Public Class CadClassificacao
         ' A Result of -1 means validation failed, and then nothing is saved and the form stays in
         ' edit mode.
         If (Validacao.Result <> -1) Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub
 
@@ -181,7 +183,7 @@ Public Class CadClassificacao
 
     '7) NESTA SEÇÃO TODAS AS ROTINAS COM ACESSO AO BD
 
-    Public Sub GravaRegistro()
+    Public Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaClassificacao", "StoredProcedure")
         '*Cadastro
         RotinasDll.AddValue("@ClsCodigo", Validacao.nulo(RTrim(lblClsCodigo.Text), 0), SqlDbType.Int)
@@ -200,6 +202,7 @@ Public Class CadClassificacao
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -207,9 +210,9 @@ Public Class CadClassificacao
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
-    Public Sub ExcluiRegistro()
+    Public Function ExcluiRegistro() As Boolean
         ' A delete runs only when a code is selected; otherwise only an alert is shown.
         If Not (RTrim(lblClsCodigo.Text) = "") And (RTrim(Not (lblClsCodigo.Text = "0"))) Then
             RotinasDll.ExecSql("banco", "stpWebExcluiClassificacao", "StoredProcedure")
@@ -219,6 +222,7 @@ Public Class CadClassificacao
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 ' The delete failed, so the description of the record that still exists is shown
@@ -230,7 +234,7 @@ Public Class CadClassificacao
         Else
             ClientScripts.ClientAlert("Classificação não selecionada!")
         End If
-    End Sub
+    End Function
 
     Public Sub CarregaDbgrid()
         ' The grid is bound straight to the open reader, so the connection is closed only after

@@ -133,7 +133,7 @@ Public Class CadDescricaoTitulo
     Function BotoesMostrar()
         btnIncluir.Enabled = True
         btnAlterar.Enabled = True
-        btnExcluir.Enabled = False
+        btnExcluir.Enabled = True
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
         btnPesquisar.Enabled = False
@@ -183,11 +183,12 @@ Public Class CadDescricaoTitulo
         lblstatus.Text = "" 'Limpa status
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        ' LimpaTela must stay after ExcluiRegistro, because the delete reads the record code from
-        ' lbltICCodigo.
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            ' LimpaTela must stay after ExcluiRegistro, because the delete reads the record code from
+            ' lbltICCodigo.
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
 
@@ -197,11 +198,12 @@ Public Class CadDescricaoTitulo
         ' A Result of -1 stops the save. Fields and buttons then stay in edit mode so the user can
         ' correct the input.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub
 
@@ -221,7 +223,7 @@ Public Class CadDescricaoTitulo
     '*************************************************
     '*** Sessão de rotinas de ação com a Base  ***
     '*************************************************
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaDescricaoTitulo", "StoredProcedure")
 
         'Adiciona os parâmetros que serão utilizados na inserção ou alteração
@@ -254,6 +256,7 @@ Public Class CadDescricaoTitulo
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else 'Caso o ponteiro retorne vazio, erro na inclusão/alteração
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -264,8 +267,8 @@ Public Class CadDescricaoTitulo
         ' failed.
         RotinasDll.Comando.Connection.Close() 'Fechando conexão com a base
 
-    End Sub
-    Sub ExcluiRegistro()
+    End Function
+    Function ExcluiRegistro() As Boolean
 
         ' A record counts as selected only when the code label is neither empty nor "0". Both
         ' checks are evaluated, since And does not short-circuit.
@@ -279,6 +282,7 @@ Public Class CadDescricaoTitulo
                 ' a successful delete.
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 ' After a failed delete, the record is reloaded into the fields.
@@ -288,7 +292,7 @@ Public Class CadDescricaoTitulo
         Else
             ClientScripts.ClientAlert("Título não selecionado!")
         End If
-    End Sub
+    End Function
 
     Sub PopulaList()
 
@@ -356,6 +360,7 @@ Public Class CadDescricaoTitulo
                 If dr.Read() Then
                     edtTicDescricao.Text = RTrim(dr.Item("TicDescricao") & " ")
                     lstClsCodigo.SelectedValue = RTrim(dr.Item("Clscodigo") & " ")
+                    rdbFlagSituacao.SelectedValue = RTrim(dr.Item("FlagSituacao") & " ")
                 Else
                     ClientScripts.ClientAlert("Título Não Encontrado")
                 End If

@@ -113,7 +113,7 @@ Public Class CadFuncionario
             DESABILITACAMPOS()                              'desabilita os campos da tela
             DesabilitaBotoes()
             If Request.QueryString("FunCodigo") <> "" And Request.QueryString("FunCodigo") <> "0" Then
-                lblalucodigo.Text = RTrim(Request.QueryString("funCodigo"))
+                lblalucodigo.Text = Server.HtmlEncode(RTrim(Request.QueryString("funCodigo")))
                 MOSTRADADOS()
                 HabilitaBotoes()
             End If
@@ -245,10 +245,11 @@ Public Class CadFuncionario
         lblstatus.Text = ""
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
-        DESABILITACAMPOS()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+            DESABILITACAMPOS()
+        End If
     End Sub
 
 
@@ -259,11 +260,12 @@ Public Class CadFuncionario
 
         validacampos()
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            DESABILITACAMPOS()
-            HabilitaBotoes()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                DESABILITACAMPOS()
+                HabilitaBotoes()
+            End If
         End If
     End Sub
     '   +----------------------------------------------------------------------------+
@@ -286,7 +288,7 @@ Public Class CadFuncionario
     '   +----------------------------------------------------------------------------+
     '   |                           grava um novo Aluno                              |
     '   +----------------------------------------------------------------------------+
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         '----------------------------------------------------------------------------------------------------------
         ' TABELA E USO : aluno e tcadastro
         ' stored procedure stpWebGravaCadastro - INSERE OU ATUALIZA UM REGISTRO NA TABELA Aluno e TCadastro
@@ -326,7 +328,8 @@ Public Class CadFuncionario
                     lblalucodigo.Text = dr("Codigo")
                 Else
                 End If
-                Grava_Funcionario_Na_Tabela_Funcionario()
+                RotinasDll.Comando.Connection.Close()
+                GravaRegistro = Grava_Funcionario_Na_Tabela_Funcionario()
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -335,10 +338,10 @@ Public Class CadFuncionario
         End Try
         RotinasDll.Comando.Connection.Close()
 
-    End Sub
+    End Function
 
 
-    Sub Grava_Funcionario_Na_Tabela_Funcionario()
+    Function Grava_Funcionario_Na_Tabela_Funcionario() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaFuncionario", "StoredProcedure")
 
         RotinasDll.AddValue("@AluCodigo", Validacao.nulo(RTrim(lblalucodigo.Text), 0), SqlDbType.Int)
@@ -367,6 +370,7 @@ Public Class CadFuncionario
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                Grava_Funcionario_Na_Tabela_Funcionario = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -375,12 +379,12 @@ Public Class CadFuncionario
         End Try
         RotinasDll.Comando.Connection.Close()
 
-    End Sub
+    End Function
 
     '   +----------------------------------------------------------------------------+
     '   |                         exclui um  Aluno                                   |
     '   +----------------------------------------------------------------------------+
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
         If RTrim(lblalucodigo.Text) <> "" And RTrim(lblalucodigo.Text <> "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiFuncionario", "StoredProcedure")
             RotinasDll.AddValue("@AluCodigo", lblalucodigo.Text, SqlDbType.Int)
@@ -388,6 +392,7 @@ Public Class CadFuncionario
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 Me.MOSTRADADOS()
@@ -396,7 +401,7 @@ Public Class CadFuncionario
         Else
             ClientScripts.ClientAlert("Funcionário não selecionado!")
         End If
-    End Sub
+    End Function
 
 
     '   +----------------------------------------------------------------------------+

@@ -109,7 +109,7 @@ Public Class CadTipoEndereco
     Function BotoesMostrar()
         btnIncluir.Enabled = True
         btnAlterar.Enabled = True
-        btnExcluir.Enabled = False
+        btnExcluir.Enabled = True
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
         btnPesquisar.Enabled = False
@@ -154,9 +154,10 @@ Public Class CadTipoEndereco
         ' The buttons are reset before the delete runs, so they end in the initial state whatever
         ' the outcome.
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
 
@@ -165,10 +166,11 @@ Public Class CadTipoEndereco
         ' A Result of -1 means validation failed. Nothing is saved and the buttons stay as they
         ' are.
         If (Not Validacao.Result = -1) Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+            End If
         End If
     End Sub
 
@@ -183,7 +185,7 @@ Public Class CadTipoEndereco
         DESABILITACAMPOS()
     End Sub
 
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaTipoEndereco", "StoredProcedure")
         ' LimpaTela leaves a single space in the label, so rtrim is needed for a blank code to
         ' reach nulo as an empty string.
@@ -203,6 +205,7 @@ Public Class CadTipoEndereco
               Else
                 Me.ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
               End If
+              GravaRegistro = True
             Else
               Me.ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -212,9 +215,9 @@ Public Class CadTipoEndereco
         ' This sits after the Try, so the connection is closed both after success and after a
         ' caught error.
         RotinasDll.Comando.Connection.Close
-    End Sub
+    End Function
 
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
         If (Not rtrim(lblTenCodigo.Text) = "" And rtrim(Not lblTenCodigo.Text = "0")) Then
             RotinasDll.ExecSql("banco", "stpWebExcluiTipoEndereco", "StoredProcedure")
             RotinasDll.AddValue("@TenCodigo", lblTenCodigo.Text, SqlDbType.Int)
@@ -222,17 +225,18 @@ Public Class CadTipoEndereco
               RotinasDll.Comando.Connection.Open
                 RotinasDll.Comando.ExecuteReader()
                 Me.ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 Me.ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
-                ' The record is reloaded after a failed delete, but btnExcluirClick still calls
-                ' LimpaTela once this returns.
+                ' The record is reloaded after a failed delete, and btnExcluirClick then leaves it
+                ' on screen.
                 MOSTRADADOS()
             End Try
             RotinasDll.Comando.Connection.Close
         Else
             Me.ClientScripts.ClientAlert("Banco não selecionado!")
         End If
-    End Sub
+    End Function
 
     Sub CarregaDbgrid()
       ' A hidden grid is neither queried nor bound.

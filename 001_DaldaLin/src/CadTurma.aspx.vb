@@ -159,9 +159,10 @@ Public Class CadTurma
         ' Emptied because no insert or change is in progress after a delete.
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
     'rotina ao clicar no botão Salvar
@@ -170,11 +171,12 @@ Public Class CadTurma
         ' A Result of -1 from the checks in validacampos stops the save; any other value lets it
         ' through.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         Else
         End If
     End Sub
@@ -191,7 +193,7 @@ Public Class CadTurma
     End Sub
 
     'rotina para gravar o registro no banco
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaTurma", "StoredProcedure")
         RotinasDll.AddValue("@TurCodigo", Validacao.nulo(RTrim(lblTurCodigo.Text), 0), SqlDbType.Int)
         RotinasDll.AddValue("@CurCodigo", Validacao.nulo(RTrim(lstCurCodigo.SelectedItem.Value), 0), SqlDbType.Int)
@@ -213,6 +215,7 @@ Public Class CadTurma
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -222,9 +225,9 @@ Public Class CadTurma
         ' Close sits outside the Try, so it runs both after success and after a caught error.
         RotinasDll.Comando.Connection.Close()
 
-    End Sub
+    End Function
     'rotina para excluir registro do banco
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
         If RTrim(lblTurCodigo.Text) <> "" And RTrim(lblTurCodigo.Text <> "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiTurma", "StoredProcedure")
             RotinasDll.AddValue("@TurCodigo", lblTurCodigo.Text, SqlDbType.Int)
@@ -232,6 +235,7 @@ Public Class CadTurma
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 MOSTRADADOS()
@@ -241,7 +245,7 @@ Public Class CadTurma
             ' Reached when no class has been picked from the grid.
             ClientScripts.ClientAlert("Turma não selecionada!")
         End If
-    End Sub
+    End Function
     Sub PopulaList()
         RotinasDll.ShowList("SELECT curCodigo, CurDescricao FROM Curso ORDER BY CurDescricao", "banco", lstCurCodigo, "CurDescricao", "CurCodigo")
         RotinasDll.InserirList(lstCurCodigo, "Selecione uma opção", 0)

@@ -134,12 +134,13 @@ Public Class Digitalizar
         lblstatus.Text = ""
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
-        webforms.DisableFields(Me)
-        MenuSecundario_Liberado()
-        ImgPreview.Visible = False     
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+            webforms.DisableFields(Me)
+            MenuSecundario_Liberado()
+            ImgPreview.Visible = False     
+        End If
     End Sub
     Sub btnSalvarClick(ByVal obj As System.Object, ByVal e As System.EventArgs)
 
@@ -229,6 +230,7 @@ Public Class Digitalizar
             'Grava Registro 
             If UCase(edtflagincatu.Text) = "I" Then
 
+                edtExtensao.Text = Mid(System.IO.Path.GetExtension(filUpload.Value), 2)
                 If UCase(edtExtensao.Text) = "JPG" Or UCase(edtExtensao.Text) = "GIF" Or UCase(edtExtensao.Text) = "PNG" Or UCase(edtExtensao.Text) = "CDR" Or UCase(edtExtensao.Text) = "BMP" Or UCase(edtExtensao.Text) = "DOC" Or UCase(edtExtensao.Text) = "XLS" Or UCase(edtExtensao.Text) = "TXT" Or UCase(edtExtensao.Text) = "PDF" Then
                     Response.Buffer = True
                     Dim Caminho1, Caminho2
@@ -252,6 +254,7 @@ Public Class Digitalizar
                     End Try
                     RotinasDll.Comando.Connection.Close()
 
+                    lblimgcodigo.Text = ""
                     If GravaRegistro() <> False Then
                         Try
                             Dim upFile As HttpPostedFile
@@ -278,12 +281,16 @@ Public Class Digitalizar
                             End If
                         Catch ex As Exception
                             lblstatus.Text = "Há erros!. " & ex.Message
+                            ExcluiRegistro()
                         End Try
                         If Err.Number <> 0 Then ClientScripts.ClientAlert("Erro no Upload :: " & Err.Description)
                     Else
                         ClientScripts.ClientAlert("|Erro Ao Salvar - GravaRegistro () - Registro Não Gravado  |")
                         ExcluiRegistro()
                     End If
+                Else
+                    ClientScripts.ClientAlert("Arquivo selecionado ( " & edtOpeCaminho.Text & " ) inválido ! Não é uma imagem ou documento (.doc,.xls,.txt,.pdf), por favor selecione outro Arquivo !!")
+                    ImgPreview.Visible = False
                 End If
             Else
                 If GravaRegistro() <> False Then
@@ -309,9 +316,6 @@ Public Class Digitalizar
                 Else
                     ClientScripts.ClientAlert("Preencha ao menos a Descrição !!!")
                 End If
-            Else
-                ClientScripts.ClientAlert("Arquivo selecionado ( " & edtOpeCaminho.Text & " ) inválido ! Não é uma imagem ou documento (.doc,.xls,.txt,.pdf), por favor selecione outro Arquivo !!")
-                ImgPreview.Visible = False
             End If
         End If
 
@@ -326,6 +330,7 @@ Public Class Digitalizar
         RotinasDll.AddValue("@ImovPath", movpath, SqlDbType.Char)
         RotinasDll.AddValue("@ImovDescricao", Validacao.nulo(edtdescricao.Text, " "), SqlDbType.Char)
         RotinasDll.AddValue("@movCodigo", edtMovcodigo.Text, SqlDbType.Int)
+        Dim conexao As SqlConnection = RotinasDll.Comando.Connection
         Try
             RotinasDll.Comando.Connection.Open()
             dr = RotinasDll.Comando.ExecuteReader()
@@ -337,28 +342,32 @@ Public Class Digitalizar
         Catch ex As Exception
             ClientScripts.ClientAlert("Erro 004: " & ex.Message)
             Return False
+        Finally
+            conexao.Close()
         End Try
         RotinasDll.Comando.Connection.Close()
 
     End Function
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
         If lblimgcodigo.Text <> "" And lblimgcodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "STPWEBEXCLUIMovimentoIMAGEM", "StoredProcedure")
             RotinasDll.AddValue("@ImovCodigo", lblimgcodigo.Text, SqlDbType.Int)
-            RotinasDll.AddValue("@Parametro", "del """ & Replace(ConfigurationSettings.AppSettings("CaminhoDigitalizacao") & UCase(LTrim(RTrim(edtMovcodigo.Text))) & "\" & edtOpeCaminho.Text, """", "") & """", SqlDbType.Char)
+            RotinasDll.AddValue("@Parametro", "del """ & Replace(ConfigurationSettings.AppSettings("CaminhoDigitalizacao") & UCase(LTrim(RTrim(edtMovcodigo.Text))) & "\" & System.IO.Path.GetFileName(edtOpeCaminho.Text), """", "") & """", SqlDbType.Char)
             Try
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
                 RotinasDll.Comando.Connection.Close()
             Catch ex As Exception
                 ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
+                RotinasDll.Comando.Connection.Close()
             End Try
         Else
             ClientScripts.ClientAlert("Registro não selecionado!")
         End If
-    End Sub
+    End Function
     Sub CarregaDbgrid()
         RotinasDll.ExecSql("banco", "StpWebMostraMovImagemDataGrid", "StoredProcedure")
         RotinasDll.AddValue("@movcodigo", edtMovcodigo.Text, SqlDbType.Int)
@@ -370,6 +379,7 @@ Public Class Digitalizar
         Catch ex As Exception
             ClientScripts.ClientAlert(ex.Message)
             BotoesErro()
+            RotinasDll.Comando.Connection.Close()
         End Try
     End Sub
     

@@ -56,7 +56,8 @@ Public Class Login
         Dim admin As Boolean = False
         Dim senha As String = Replace(edtsenha.Text, "'", " ")
 
-        ticket = New FormsAuthenticationTicket(1, usuario & "&" & senha & "&" & Perfil, Date.Now, Date.Now.AddMinutes(30), admin, senha, FormsAuthentication.FormsCookiePath)
+        ' the second part of the name is left empty: the password is not kept in the ticket (cookie)
+        ticket = New FormsAuthenticationTicket(1, usuario & "&&" & Perfil, Date.Now, Date.Now.AddMinutes(30), admin, "", FormsAuthentication.FormsCookiePath)
 
         cookiestr = FormsAuthentication.Encrypt(ticket)
 
@@ -88,14 +89,16 @@ Public Class Login
             If reader.Read Then
                 Session("Linguagem") = Request.QueryString("Linguagem")
                 Perfil = reader("PerDescricao")
+                Rotinasdll.Comando.Connection.Close()
                 CriarTicket(Perfil)
             Else
                 lblstatus.Text = ">>> NOME DO USUÁRIO OU SENHA INCORRETO(S)! <<<"
             End If
 
         Catch ex As Exception
-            lblstatus.Text = ">>> NOME DO USUÁRIO OU SENHA INCORRETO(S)! <<<"
+            ClientScripts.ClientAlert(ex.Message)
         End Try
+        Rotinasdll.Comando.Connection.Close()
 
     End Sub
     Public Sub ValidaCampos()
@@ -120,6 +123,7 @@ Public Class Login
         Catch ex As Exception
             lblstatus.Text = ex.Message
         End Try
+        Rotinasdll.Comando.Connection.Close()
 
 
     End Sub

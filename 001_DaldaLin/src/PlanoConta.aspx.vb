@@ -118,7 +118,7 @@ Public Class PlanoConta
             ' and enables the line-items button.
             If (Request.QueryString("PLCCodigo") <> "" And Request.QueryString("PLCCodigo") <> "0") Then
 
-                lblPlcCodigo.Text = RTrim(Request.QueryString("PLCCodigo"))
+                lblPlcCodigo.Text = Server.HtmlEncode(RTrim(Request.QueryString("PLCCodigo")))
                 MOSTRADADOS()
                 HabilitaBotoes()
 
@@ -235,9 +235,10 @@ Public Class PlanoConta
         Me.PopulaList()
         edtflagincatu.Value = ""
         botoesCadastro()
-        ExcluiRegistro()
-        LimpaTela()
-        DESABILITACAMPOS()
+        If ExcluiRegistro() Then
+            LimpaTela()
+            DESABILITACAMPOS()
+        End If
     End Sub
 
     Sub btnSalvarClick(ByVal obj As Object, ByVal e As System.EventArgs)
@@ -246,11 +247,12 @@ Public Class PlanoConta
         ' A result of -1 from Validacao blocks the save.
         If Validacao.Result <> -1 Then
 
-            GravaRegistro()
-            botoesCadastro()
-            DESABILITACAMPOS()
-            BotoesMostrar()
-            HabilitaBotoes()
+            If GravaRegistro() Then
+                botoesCadastro()
+                DESABILITACAMPOS()
+                BotoesMostrar()
+                HabilitaBotoes()
+            End If
         End If
 
     End Sub
@@ -305,7 +307,7 @@ Public Class PlanoConta
         DESABILITACAMPOS()
     End Sub
 
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
 
         RotinasDll.ExecSql("BANCO", "StpWebGravaPlanoContas", "StoredProcedure")
         RotinasDll.AddValue("@PlcCodigo", Validacao.nulo(RTrim(Me.lblPlcCodigo.Text), 0), SqlDbType.Int)
@@ -336,6 +338,7 @@ Public Class PlanoConta
                     Me.lblPlcCodigo.Text = dr("Codigo")
                     Me.ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 Me.ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -345,9 +348,9 @@ Public Class PlanoConta
         ' The Close runs after the Try, so it also runs after a caught error. Closing the
         ' connection also ends the reader left open in dr.
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
 
         If (RTrim(Me.lblPlcCodigo.Text) <> "" And RTrim(Not (Me.lblPlcCodigo.Text = "0"))) Then
 
@@ -360,6 +363,7 @@ Public Class PlanoConta
                 ' raised.
                 RotinasDll.Comando.ExecuteReader()
                 Me.ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
 
             Catch ex As Exception
                 Me.ClientScripts.ClientAlert("ERRO Exclusão : " + ex.Message)
@@ -370,7 +374,7 @@ Public Class PlanoConta
             Me.ClientScripts.ClientAlert("Boleto não selecionado!")
         End If
 
-    End Sub
+    End Function
 
     Sub PopulaList()
         ' The join with tipocontabanco adds no column. It only keeps accounts whose type exists.
@@ -480,7 +484,7 @@ Public Class PlanoConta
         ' VB does not interpret \n; it stays as a backslash followed by n.
         pb = "Atenção! Verifique o(s) seguinte(s) campo(s): \n"
         Validacao.allvalidator(Me.edtDescricao.Text, "nulo", "Descricao / Nome do Plano de contas", "", pb)
-        Validacao.allvalidator(CStr(edtdiavencimenento.Text = ""), "nulo", "Dia para Vencimento", "", pb)
+        Validacao.allvalidator(Me.edtdiavencimenento.Text, "nulo", "Dia para Vencimento", "", pb)
         Validacao.allvalidator(Me.edtanovigencia.Text, "nulo", "Ano de Vigência", "", pb)
         Validacao.allvalidator(Me.edtObservacoes.Text, "nulo", "Observações", "", pb)
         ' The "finaliza" call must stay last; the earlier calls only add to pb.
@@ -547,9 +551,10 @@ Public Class PlanoConta
 
             Catch ex As Exception
                 Me.ClientScripts.ClientAlert(ex.Message)
-                ' After a failed search all six buttons stay disabled until the mode is switched
-                ' back.
+                ' After a failed search the form buttons stay disabled until the mode is switched
+                ' back; Pesquisar stays enabled to switch it.
                 BotoesErro()
+                btnPesquisar.Enabled = True
             End Try
 
             'fecha a conexão

@@ -91,13 +91,13 @@ Public Class RelCursoTurma
 
 
         Response.ContentType = CrystalExport.relacionar(lstTipoExportacao.SelectedItem.Value)
-        ' The export value is appended directly to "relatorio"; for example, "pdf" gives
-        ' "relatoriopdf".
+        ' The export value is appended directly to "relatorio"; the list values carry their dot,
+        ' so ".pdf" gives "relatorio.pdf".
         Response.AddHeader("content-disposition", "attachment; filename = relatorio" + lstTipoExportacao.SelectedItem.Value)
         Response.WriteFile(CrystalExport.CreateReport("TEMP", lstTipoExportacao.SelectedItem.Value, "PDF"))
         Response.Flush()
-        ' Close ends the response so no page markup follows the file.
-        Response.Close()
+        ' End ends the response so no page markup follows the file.
+        Response.End()
     End Sub
 
     Private Sub btnImprimir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImprimir.Click

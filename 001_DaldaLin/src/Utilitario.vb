@@ -1,4 +1,4 @@
-' The signed-in name is "user&password&profile"; PegarParametro returns its n-th part, from 1.
+' The signed-in name is "user&&profile"; PegarParametro returns its n-th part, from 1.
 Public Class Utilitario
     Public Function PegarParametro(ByVal Texto As String, ByVal Posicao As Integer) As String
         Dim partes() As String = Split(Texto & "", "&")

@@ -225,7 +225,10 @@ Public Class baixatitulo
                 If Tb2.Text <> "" And Tb.Text <> "" Then
                     ' Cells(0) of each row carries the movement code passed to
                     ' stpWebGravaBaixaTitulo.
-                    Gravar(DataGrid.Items(Item.ItemIndex).Cells(0).Text, Tb2.Text, Tb.Text, vcor.SelectedItem.Value)
+                    If Not Gravar(DataGrid.Items(Item.ItemIndex).Cells(0).Text, Tb2.Text, Tb.Text, vcor.SelectedItem.Value) Then
+                        x = -1
+                        mensagem = mensagem & DataGrid.Items(Item.ItemIndex).Cells(0).Text & "\n"
+                    End If
                 End If
             End If
         Next
@@ -237,11 +240,11 @@ Public Class baixatitulo
         Return True
     End Function
     ''' <summary>
-    ''' Stores one row. Success means the procedure returns at least one row, and an empty result
-    ''' shows an alert. Exceptions are caught here, so one failing row does not stop the rest of the
-    ''' loop in ListaOrdem.
+    ''' Stores one row and returns True on success. Success means the procedure returns at least one
+    ''' row; an empty result or an exception shows an alert and returns False. Exceptions are caught
+    ''' here, so one failing row does not stop the rest of the loop in ListaOrdem.
     ''' </summary>
-    Sub Gravar(ByVal MovCodigo As String, ByVal DataPag As String, ByVal DataConc As String, ByVal Pagamento As String)
+    Function Gravar(ByVal MovCodigo As String, ByVal DataPag As String, ByVal DataConc As String, ByVal Pagamento As String) As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaBaixaTitulo", "StoredProcedure")
         RotinasDll.AddValue("@movCodigo", CInt(Validacao.nulo(RTrim(MovCodigo), 0)), SqlDbType.Int)
         RotinasDll.AddValue("@MovDataPagamento", Validacao.nulo(RTrim(DataPag), "01/01/1900"), SqlDbType.Char)
@@ -253,13 +256,15 @@ Public Class baixatitulo
             RotinasDll.Comando.Connection.Open()
             dr = RotinasDll.Comando.ExecuteReader
             If dr.Read Then
+                Gravar = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
         Catch excecao As Exception
+            ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & excecao.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
     Sub populalistpesquisa()
         RotinasDll.ShowList("SELECT clscodigo , clsdescricao FROM classificacao ORDER BY clsdescricao", "banco", lstPesClassificacao, "clsDescricao", "clscodigo")
         RotinasDll.InserirList(lstPesClassificacao, "Todas", CStr(0))

@@ -141,7 +141,7 @@ Public Class CadContaBanco
 
         btnIncluir.Enabled = True
         btnAlterar.Enabled = True
-        btnExcluir.Enabled = False
+        btnExcluir.Enabled = True
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
         btnPesquisar.Enabled = False
@@ -184,9 +184,10 @@ Public Class CadContaBanco
         lblstatus.Text = ""
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
 
@@ -195,11 +196,12 @@ Public Class CadContaBanco
         ' A Result of -1 means a required field failed validation. The save is skipped and the
         ' form stays editable with Salvar and Cancelar on.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub
 
@@ -214,7 +216,7 @@ Public Class CadContaBanco
     End Sub
 
     'inclui ou atualiza
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
 
         RotinasDll.ExecSql("BANCO", "stpWebGravaContaBanco", "StoredProcedure")
 
@@ -237,6 +239,7 @@ Public Class CadContaBanco
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -246,9 +249,9 @@ Public Class CadContaBanco
 
         RotinasDll.comando.Connection.Close()
 
-    End Sub
+    End Function
 
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
 
         If RTrim(lblcbcCodigo.Text) <> "" And RTrim(lblcbcCodigo.Text <> "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiBanco", "StoredProcedure")
@@ -259,6 +262,7 @@ Public Class CadContaBanco
                 ' The procedure marks the account inactive rather than removing it. The grid
                 ' reload that follows shows the result.
                 ClientScripts.ClientAlert("O Registro foi Marcado como Inativo com sucesso!")
+                ExcluiRegistro = True
             Catch err As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & err.Message)
                 MOSTRADADOS()
@@ -268,7 +272,7 @@ Public Class CadContaBanco
             ClientScripts.ClientAlert("Conta não selecionada!")
         End If
 
-    End Sub
+    End Function
 
     Sub PopulaList()
 
@@ -320,8 +324,8 @@ Public Class CadContaBanco
     End Sub
 
     ''' <summary>
-    ''' This is the grid row command: it loads the chosen account read-only and offers Incluir or
-    ''' Alterar.
+    ''' This is the grid row command: it loads the chosen account read-only and offers Incluir,
+    ''' Alterar or Excluir (inactivate).
     ''' </summary>
     Sub RetornacLIENTE(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
         lblstatus.Text = ""

@@ -159,9 +159,10 @@ Public Class cadCurso
         edtflagincatu.Text = ""
         botoesCadastro()
         ' This must run before LimpaTela, which blanks the code it reads.
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+        End If
         DESABILITACAMPOS()
     End Sub
 
@@ -170,10 +171,11 @@ Public Class cadCurso
         validacampos()
         ' A Result of -1 from validacampos skips the save and leaves the fields editable.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+            End If
         End If
 
 
@@ -189,7 +191,7 @@ Public Class cadCurso
         DESABILITACAMPOS()
     End Sub
 
-    Public Sub GravaRegistro()
+    Public Function GravaRegistro() As Boolean
 
         'Seta o nome da stored procedure que será executada
         RotinasDll.execsql("BANCO", "stpWebGravaCurso", "StoredProcedure")
@@ -215,6 +217,7 @@ Public Class cadCurso
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -223,9 +226,9 @@ Public Class cadCurso
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & b.Message)
         End Try
         RotinasDll.Comando.Connection.Close() 'sempre fechar a conexão com o banco
-    End Sub
+    End Function
 
-    Public Sub ExcluiRegistro()
+    Public Function ExcluiRegistro() As Boolean
 
         ' LimpaTela leaves a single space, so the code is trimmed before the blank test.
         If RTrim(lblCurCodigo.Text) <> "" And RTrim(lblCurCodigo.Text <> "0") Then
@@ -235,10 +238,11 @@ Public Class cadCurso
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch b As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & b.Message)
-                ' Reloads the fields after a failed delete, since the caller clears the screen
-                ' next.
+                ' Reloads the fields after a failed delete, which the caller then leaves on
+                ' screen.
                 MOSTRADADOS()
             End Try
             RotinasDll.Comando.Connection.Close()
@@ -246,7 +250,7 @@ Public Class cadCurso
             ClientScripts.ClientAlert("Curso não selecionado!")
         End If
 
-    End Sub
+    End Function
 
     Public Sub CarregaDbgrid()
         'Carrega na grid os campo selecionados na store procedure para o usuario não ficar digitando coisas dentro da tela
@@ -297,7 +301,7 @@ Public Class cadCurso
                 If dr.Read Then
                     'passara os dados para os campos do formularios
                     edtDescricao.Text = RTrim(dr("CurDescricao") & " ")
-                    lblDataCadastro.Text = String.Format("{0:dd/MM/yyyy}", RTrim(dr("CurDataCadastro") & " "))
+                    lblDataCadastro.Text = String.Format("{0:dd/MM/yyyy}", dr("CurDataCadastro"))
                     edtCargaHoraria.Text = RTrim(dr("CurCargaHR") & " ")
                     ' The value must match an item of the radio list, otherwise setting
                     ' SelectedValue throws.

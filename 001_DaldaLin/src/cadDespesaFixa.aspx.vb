@@ -185,12 +185,12 @@ Public Class CadDespesaFixa
     Public Sub btnPesquisarClick(ByVal obj As Object, ByVal e As System.EventArgs)
     End Sub
     ''' <summary>
-    ''' Returns the buttons to the idle state but does not reset edtflagincatu.
+    ''' Returns the buttons to the idle state and locks the fields but does not reset edtflagincatu.
     ''' </summary>
     Public Sub btnCancelarClick(ByVal obj As Object, ByVal e As System.EventArgs)
         lblstatus.Text = ""
         botoesCadastro()
-        webforms.EnabledFields(Me)
+        webforms.DisableFields(Me)
         MenuSecundario_Liberado()
     End Sub
 #End Region

@@ -235,20 +235,22 @@ Public Class CadEnderecoAluno
         lblstatus.Text = ""
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
-        DESABILITACAMPOS()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+            DESABILITACAMPOS()
+        End If
     End Sub
 
     Public Sub btnSalvarClick(ByVal obj As Object, ByVal e As EventArgs)
         validacampos()
         If Not (Validacao.Result = -1) Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub
 
@@ -265,7 +267,7 @@ Public Class CadEnderecoAluno
 
 #Region "Gravação do registro"
 
-    Public Sub GravaRegistro()
+    Public Function GravaRegistro() As Boolean
 
         RotinasDll.ExecSql("banco", "stpWebGravaEnderecoAluno", "StoredProcedure")
         RotinasDll.AddValue("@EndCodigo", Validacao.nulo(RTrim(lblendcodigo.Text), 0), SqlDbType.Int)
@@ -292,6 +294,7 @@ Public Class CadEnderecoAluno
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -299,9 +302,9 @@ Public Class CadEnderecoAluno
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
-    Public Sub ExcluiRegistro()
+    Public Function ExcluiRegistro() As Boolean
 
         If RTrim(lblendcodigo.Text) <> "" And RTrim(lblendcodigo.Text <> "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiEnderecoAluno", "StoredProcedure")
@@ -310,6 +313,7 @@ Public Class CadEnderecoAluno
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 MOSTRADADOS()
@@ -318,7 +322,7 @@ Public Class CadEnderecoAluno
         Else
             ClientScripts.ClientAlert("Endereço Aluno não selecionado!")
         End If
-    End Sub
+    End Function
 
 #End Region
 
@@ -386,6 +390,8 @@ Public Class CadEnderecoAluno
                     edtEndComplemento.Text = RTrim(dr("EndComplemento") & " ")
                     edtEndReferencia.Text = RTrim(dr("EndReferencia") & " ")
                     edtEndObs.Text = RTrim(dr("EndObs") & " ")
+                    lstTenCodigo.SelectedValue = RTrim(dr("TenCodigo") & " ")
+                    rdbFlagSituacao.SelectedValue = RTrim(dr("FlagSituacao") & " ")
 
                 Else
                     ClientScripts.ClientAlert("Endereço do Aluno Não Encontrado")

@@ -85,7 +85,7 @@ Public Class CadFuncionarioEndereco
             DESABILITACAMPOS()
             DesabilitaBotoes()
             If (Request.QueryString("FunCodigo") <> "") And (Request.QueryString("FunCodigo") <> "0") Then
-                LBLALUCODIGO.Text = RTrim(Request.QueryString("FunCodigo"))
+                LBLALUCODIGO.Text = Server.HtmlEncode(RTrim(Request.QueryString("FunCodigo")))
                 MOSTRADADOS()
                 HabilitaBotoes()
             End If
@@ -176,19 +176,21 @@ Public Class CadFuncionarioEndereco
         lblstatus.Text = ""
         edtflagincatu.Text = ""
         botoesCadastro()
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
-        DESABILITACAMPOS()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+            DESABILITACAMPOS()
+        End If
     End Sub
     Public Sub btnSalvarClick(ByVal obj As Object, ByVal e As System.EventArgs)
         validacampos()
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub
     Public Sub btnPesquisarClick(ByVal obj As Object, ByVal e As System.EventArgs)
@@ -200,7 +202,7 @@ Public Class CadFuncionarioEndereco
         botoesCadastro()
         DESABILITACAMPOS()
     End Sub
-    Public Sub GravaRegistro()
+    Public Function GravaRegistro() As Boolean
         RotinasDll.ExecSql("banco", "stpWebGravaEnderecoAluno", "StoredProcedure")
         RotinasDll.AddValue("@EndCodigo", Validacao.nulo(RTrim(lblendcodigo.Text), 0), SqlDbType.Int)
         RotinasDll.AddValue("@TenCodigo", Validacao.nulo(RTrim(lstTenCodigo.SelectedItem.Value), 0), SqlDbType.Int)
@@ -227,6 +229,7 @@ Public Class CadFuncionarioEndereco
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -237,8 +240,8 @@ Public Class CadFuncionarioEndereco
 
         RotinasDll.Comando.Connection.Close()
 
-    End Sub
-    Public Sub ExcluiRegistro()
+    End Function
+    Public Function ExcluiRegistro() As Boolean
 
         If RTrim(lblendcodigo.Text) <> "" And RTrim(lblendcodigo.Text <> "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiEnderecoAluno", "StoredProcedure")
@@ -247,6 +250,7 @@ Public Class CadFuncionarioEndereco
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch e As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & e.Message)
                 MOSTRADADOS()
@@ -255,7 +259,7 @@ Public Class CadFuncionarioEndereco
         Else
             ClientScripts.ClientAlert("Endereço Aluno não selecionado!")
         End If
-    End Sub
+    End Function
     Public Sub PopulaList()
 
         RotinasDll.ShowList("SELECT tencodigo, tenDescricao FROM TipoEndereco ORDER BY TenDescricao", "banco", lstTenCodigo, "tenDescricao", "tenCodigo")
@@ -311,6 +315,8 @@ Public Class CadFuncionarioEndereco
                     edtEndComplemento.Text = RTrim(dr("EndComplemento") & " ")
                     edtEndReferencia.Text = RTrim(dr("EndReferencia") & " ")
                     edtEndObs.Text = RTrim(dr("EndObs") & " ")
+                    lstTenCodigo.SelectedValue = RTrim(dr("TenCodigo") & " ")
+                    rdbFlagSituacao.SelectedValue = RTrim(dr("FlagSituacao") & " ")
                 Else
                     ClientScripts.ClientAlert("Endereço do Funcionário Não Encontrado")
                 End If

@@ -222,11 +222,12 @@ Public Class CadRecBoleto
         edtflagincatu.Text = "" 'exclusão
 
         botoesCadastro()
-        ExcluiRegistro()
+        If ExcluiRegistro() Then
 
-        CarregaDbgrid()
-        LimpaTela()
-        DesabilitaCampos()
+            CarregaDbgrid()
+            LimpaTela()
+            DesabilitaCampos()
+        End If
 
     End Sub
 
@@ -235,11 +236,12 @@ Public Class CadRecBoleto
 
         validacampos()
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DesabilitaCampos()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DesabilitaCampos()
+            End If
         End If
 
     End Sub
@@ -269,7 +271,7 @@ Public Class CadRecBoleto
 
     'FUNÇÃO DE ALTERAÇÃO: GravaRegistro
 
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
 
         RotinasDll.ExecSql("banco", "stpWebGravaAlunoTurma", "StoredProcedure")
 
@@ -312,6 +314,7 @@ Public Class CadRecBoleto
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -320,11 +323,11 @@ Public Class CadRecBoleto
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub
+    End Function
 
     'FUNÇÃO DE EXCLUSÃO: ExcluiRegistro
 
-    Sub ExcluiRegistro()
+    Function ExcluiRegistro() As Boolean
 
         If RTrim(lblAltCodigo.Text) <> "" And RTrim(Not lblAltCodigo.Text = "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiAlunoTurma", "StoredProcedure")
@@ -336,6 +339,7 @@ Public Class CadRecBoleto
                 'Executa o SP
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As System.Exception
                 'Se ocorrer algum erro, imprime mensagem abaixo.
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
@@ -345,7 +349,7 @@ Public Class CadRecBoleto
         Else
             ClientScripts.ClientAlert("Matrícula Aluno não selecionada!")
         End If
-    End Sub
+    End Function
     Public Sub PopulaList()
         RotinasDll.ShowList("SELECT curCodigo, curDescricao FROM curso  ORDER BY curDescricao", "banco", lstCurDescricao, "curDescricao", "curCodigo")
         RotinasDll.InserirList(lstCurDescricao, "Curso", 0)
@@ -623,7 +627,7 @@ Public Class CadRecBoleto
     End Sub
 
     Private Sub edtalucodigo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles edtalucodigo.TextChanged
-        If (Not edtalucodigo.Text = "") AndAlso Not (CDbl(edtalucodigo.Text) = 0) Then
+        If (Not edtalucodigo.Text = "") AndAlso IsNumeric(edtalucodigo.Text) AndAlso Not (CDbl(edtalucodigo.Text) = 0) Then
             lblalucodigo.Text = edtalucodigo.Text
             CarregaDbgrid()
             HabilitaBotoes()

@@ -125,7 +125,7 @@ Public Class CadAluno
             DesabilitaBotoes()
 
             If Request.QueryString("aluCodigo") <> "" And Request.QueryString("aluCodigo") <> "0" Then
-                lblAluCodigo.Text = RTrim(Request.QueryString("aluCodigo"))
+                lblAluCodigo.Text = Server.HtmlEncode(RTrim(Request.QueryString("aluCodigo")))
                 MostraDados()
                 HabilitaBotoes()
                 BotoesMostrar()
@@ -275,10 +275,11 @@ Public Class CadAluno
         ValidaCampos()
 
         If Validacao.Result <> -1 Then
-            GravaAluno()
-            DesabilitaCampos()
-            HabilitaBotoes()
-            BotoesMostrar()
+            If GravaAluno() Then
+                DesabilitaCampos()
+                HabilitaBotoes()
+                BotoesMostrar()
+            End If
         End If
 
     End Sub
@@ -289,11 +290,12 @@ Public Class CadAluno
     '(Ok)
     Sub btnExcluirClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        ExcluiAluno()
-        DesabilitaCampos()
-        DesabilitaBotoes()
-        botoesCadastro()
-        LimpaCampos()
+        If ExcluiAluno() Then
+            DesabilitaCampos()
+            DesabilitaBotoes()
+            botoesCadastro()
+            LimpaCampos()
+        End If
     End Sub
 
 #End Region
@@ -386,7 +388,7 @@ Public Class CadAluno
 #End Region
 
 #Region "Gravando..."
-    Sub GravaAluno()
+    Function GravaAluno() As Boolean
         RotinasDll.ExecSql("BANCO", "stpWebGravaCadastro", "StoredProcedure")
         RotinasDll.AddValue("@AluCodigo", (Validacao.nulo(RTrim(lblAluCodigo.Text), 0)), SqlDbType.Int)
         RotinasDll.AddValue("@AluNome", (Validacao.nulo(edtAluNome.Text, "")), SqlDbType.Char)
@@ -421,6 +423,7 @@ Public Class CadAluno
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaAluno = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -429,7 +432,7 @@ Public Class CadAluno
         End Try
         RotinasDll.Comando.Connection.Close()
 
-    End Sub
+    End Function
 #End Region
 
 #Region "Mostra dados"
@@ -486,7 +489,7 @@ Public Class CadAluno
 
 #Region "Excluindo.."
 
-    Sub ExcluiAluno()
+    Function ExcluiAluno() As Boolean
 
         'deleta os dados da pessoa
         If RTrim(lblAluCodigo.Text) <> "" And RTrim(lblAluCodigo.Text <> "0") Then
@@ -498,6 +501,7 @@ Public Class CadAluno
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiAluno = True
                 LimpaCampos()
                 botoesCadastro()
                 lblCodigo.Text = ""
@@ -512,7 +516,7 @@ Public Class CadAluno
             ClientScripts.ClientAlert("Cliente não selecionado!")
         End If
 
-    End Sub
+    End Function
 
 #End Region
 

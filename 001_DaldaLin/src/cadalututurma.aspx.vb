@@ -279,20 +279,22 @@ Public Class CadAluTurma
         botoesCadastro()
         ' ExcluiRegistro reads lblAltCodigo, so LimpaTela, which blanks it, must run after the
         ' delete.
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
-        DESABILITACAMPOS()
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+            DESABILITACAMPOS()
+        End If
     End Sub 'Botão Excluir Cadastro.
     Sub btnSalvarClick(ByVal obj As Object, ByVal e As EventArgs) ' Botão Salvar do Cadastro.
         validacampos()
         ' A Result of -1 blocks the save and leaves the form as typed, so the user can correct it.
         If Validacao.Result <> -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+            End If
         End If
     End Sub 'Botão Salvar do Cadastro.
     Sub btnPesquisarClick(ByVal obj As Object, ByVal e As EventArgs) 'Botão de pesquisa do Cadastro.
@@ -306,7 +308,7 @@ Public Class CadAluTurma
         DESABILITACAMPOS()
     End Sub 'Botão cancelar da alteração e Inclusão.
 
-    Sub GravaRegistro() 'Inclui e Atualiza.
+    Function GravaRegistro() As Boolean 'Inclui e Atualiza.
 
         'Preenche os parêmtros do stored procedure (SP).
         RotinasDll.execsql("banco", "stpWebGravaAlunoTurma", "StoredProcedure")
@@ -356,6 +358,7 @@ Public Class CadAluTurma
                 Else
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -363,9 +366,9 @@ Public Class CadAluTurma
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub 'Inclui e Atualiza.
+    End Function 'Inclui e Atualiza.
 
-    Sub ExcluiRegistro() 'Exclui
+    Function ExcluiRegistro() As Boolean 'Exclui
         ' Deletes only a loaded enrollment; lblAltCodigo is filled when a grid row is chosen.
         If RTrim(lblAltCodigo.Text) <> "" And RTrim(lblAltCodigo.Text <> "0") Then 'Se existir uma matrícula a ser excluída.
 
@@ -376,6 +379,7 @@ Public Class CadAluTurma
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 ' After a failed delete the record is reread, so the form matches what is still
@@ -386,7 +390,7 @@ Public Class CadAluTurma
         Else
             ClientScripts.ClientAlert("Matrícula Aluno não selecionada!")
         End If
-    End Sub 'Exclui
+    End Function 'Exclui
 
 
     ''' <summary>
@@ -467,9 +471,10 @@ Public Class CadAluTurma
                     ' Appending a space and then trimming turns a NULL column into an empty string
                     ' instead of a conversion error.
                     lstCurDescricao.SelectedValue = RTrim(dr("CURcodigo") & " ")
-                    ' Loads the classes of the stored course before the stored class is selected;
-                    ' no placeholder is added to the list here.
+                    ' Loads the classes of the stored course and their 0 placeholder before the
+                    ' stored class is selected.
                     RotinasDll.showList("SELECT turcodigo , turdescricao FROM turma where curcodigo=" & RTrim(dr("CURcodigo") & " ") & "   ORDER BY turdescricao", "banco", lstTurCodigo, "turDescricao", "turcodigo")
+                    RotinasDll.inserirList(lstTurCodigo, "Selecione uma Turma", 0)
                     lstTurCodigo.SelectedValue = RTrim(dr("TurCodigo") & " ")
                     edtRecVlrTotalRecebido.Text = RTrim(dr("MovValor") & " ")
                     lblalucodigo.Text = RTrim(dr("AluCodigo") & " ")
@@ -712,9 +717,9 @@ Public Class CadAluTurma
     End Sub
 
     Private Sub edtalucodigo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles edtalucodigo.TextChanged
-        ' AndAlso skips the numeric comparison when the box is empty. Any other non-numeric text
-        ' fails that comparison with a conversion error.
-        If edtalucodigo.Text <> "" AndAlso edtalucodigo.Text <> 0 Then
+        ' AndAlso skips the numeric comparison when the box is empty or not numeric, so such text
+        ' gets the prompt below.
+        If edtalucodigo.Text <> "" AndAlso IsNumeric(edtalucodigo.Text) AndAlso edtalucodigo.Text <> 0 Then
             lblalucodigo.Text = edtalucodigo.Text
             CarregaDbgrid()
             HabilitaBotoes()

@@ -240,26 +240,28 @@ Public Class CadAPagar
         botoesCadastro()
 
 
-        ExcluiRegistro()
-        LimpaTela()
-        DESABILITACAMPOS()
-        DesabilitaBotoes()
+        If ExcluiRegistro() Then
+            LimpaTela()
+            DESABILITACAMPOS()
+            DesabilitaBotoes()
+        End If
     End Sub
     Sub btnSalvarClick(ByVal obj As Object, ByVal e As System.EventArgs)
         validacampos()
         If Validacao.Result <> -1 Then
 
-            GravaRegistro()
-            botoesCadastro()
-            DESABILITACAMPOS()
-            BotoesMostrar()
-            Call MOSTRADADOS()
-            HabilitaBotoes()
+            If GravaRegistro() Then
+                botoesCadastro()
+                DESABILITACAMPOS()
+                BotoesMostrar()
+                Call MOSTRADADOS()
+                HabilitaBotoes()
 
-            If lstRecFlagBaixa.SelectedItem.Value = "S" Then
-                lstRecFlagBaixa.Enabled = False
-                lstconta.Enabled = False
-                edtRecVlrTotalRecebido.Enabled = False
+                If lstRecFlagBaixa.SelectedItem.Value = "S" Then
+                    lstRecFlagBaixa.Enabled = False
+                    lstconta.Enabled = False
+                    edtRecVlrTotalRecebido.Enabled = False
+                End If
             End If
         End If
     End Sub
@@ -313,7 +315,7 @@ Public Class CadAPagar
         btndigitalizar.Enabled = False
 
     End Sub
-    Sub GravaRegistro()
+    Function GravaRegistro() As Boolean
 
         RotinasDll.ExecSql("BANCO", "StpWebGravaMovimentoAPagar", "StoredProcedure")
         RotinasDll.AddValue("@MOvCodigo", Validacao.nulo(RTrim(edtMovCodigo.Value), 0), SqlDbType.Int)
@@ -353,6 +355,7 @@ Public Class CadAPagar
                     lblpagcodigo.Text = dr("Codigo")
                     ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
 
@@ -362,8 +365,8 @@ Public Class CadAPagar
             ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close()
-    End Sub
-    Sub ExcluiRegistro()
+    End Function
+    Function ExcluiRegistro() As Boolean
 
         If (Not RTrim(edtMovCodigo.Value) = "") And RTrim(Not edtMovCodigo.Value = "0") Then
 
@@ -373,6 +376,7 @@ Public Class CadAPagar
                 RotinasDll.Comando.Connection.Open()
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
             Catch ex As Exception
                 ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 'Exibindo caso não tenha sido excluido
@@ -387,7 +391,7 @@ Public Class CadAPagar
         Else
             ClientScripts.ClientAlert("Boleto não selecionado!")
         End If
-    End Sub
+    End Function
 
     Sub PopulaList()
 

@@ -188,12 +188,13 @@ Public Class WebForm1
     Sub btnPesquisarClick(ByVal obj As Object, ByVal e As System.EventArgs)
     End Sub
     ''' <summary>
-    ''' The mode flag is not cleared here, unlike in btnExcluirClick.
+    ''' Clears the mode flag and locks the fields, as btnExcluirClick does.
     ''' </summary>
     Sub btnCancelarClick(ByVal obj As Object, ByVal e As System.EventArgs)
         lblstatus.Text = ""
+        edtflagincatu.Text = ""
         botoesCadastro()
-        webforms.EnabledFields(Me)
+        webforms.DisableFields(Me)
         MenuSecundario_Liberado()
     End Sub
 

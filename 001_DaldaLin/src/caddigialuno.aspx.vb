@@ -153,7 +153,7 @@ Public class cadAlunoDigitalizacao
 
     Sub MenuSecundario_Liberado()
         btnAluno.Enabled = True
-        btnEndereco.Enabled = False
+        btnEndereco.Enabled = True
         btnMatricula.Enabled = True
         btnPagamento.Enabled = True
     End Sub

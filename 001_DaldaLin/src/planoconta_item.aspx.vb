@@ -59,7 +59,7 @@ Partial Public Class PLanoCOntaIntens
             DESABILITACAMPOS()
             DesabilitaBotoes()
             If (Not Request.QueryString("plcCodigo") = "") And (Not Request.QueryString("plcCodigo") = "0") Then
-                Me.lblplccodigo.Text = RTrim(Request.QueryString("plcCodigo"))
+                Me.lblplccodigo.Text = Server.HtmlEncode(RTrim(Request.QueryString("plcCodigo")))
                 CarregaDbgrid()
                 HabilitaBotoes()
             End If
@@ -143,23 +143,25 @@ Partial Public Class PLanoCOntaIntens
         Me.edtflagincatu.Value = ""
         botoesCadastro()
         'limpa
-        ExcluiRegistro()
-        CarregaDbgrid()
-        LimpaTela()
-        DESABILITACAMPOS()
-        Me.DgPesquisa.Enabled = True
+        If ExcluiRegistro() Then
+            CarregaDbgrid()
+            LimpaTela()
+            DESABILITACAMPOS()
+            Me.DgPesquisa.Enabled = True
+        End If
     End Sub
 
     Public Sub btnSalvarClick(ByVal obj As Object, ByVal e As EventArgs)
         'grava os dados na tabela
         validacampos()
         If Not Validacao.Result = -1 Then
-            GravaRegistro()
-            CarregaDbgrid()
-            botoesCadastro()
-            LimpaTela()
-            DESABILITACAMPOS()
-            BotoesMostrar()
+            If GravaRegistro() Then
+                CarregaDbgrid()
+                botoesCadastro()
+                LimpaTela()
+                DESABILITACAMPOS()
+                BotoesMostrar()
+            End If
         End If
     End Sub
 
@@ -174,7 +176,7 @@ Partial Public Class PLanoCOntaIntens
         DESABILITACAMPOS()
         Me.DgPesquisa.Enabled = True
     End Sub
-    Public Sub GravaRegistro()
+    Public Function GravaRegistro() As Boolean
 
         'os parâmetros devem ser colocados na ordem em que eles aparecem na stored procedure
         'os dados são acrescentados à stored procedure na ordem em que são passados
@@ -204,6 +206,7 @@ Partial Public Class PLanoCOntaIntens
                     Me.lblpcicodigo.Text = CType(Me.dr.Item("Codigo"), String)
                     Me.ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
+                GravaRegistro = True
             Else
                 Me.ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
@@ -212,8 +215,8 @@ Partial Public Class PLanoCOntaIntens
         End Try
         Me.RotinasDll.Comando.Connection.Close()
 
-    End Sub
-    Public Sub ExcluiRegistro()
+    End Function
+    Public Function ExcluiRegistro() As Boolean
 
         'para exclusão é necessário apenas passar o código para a stored procedure
         'tomar cuidado quanto à chave estrangeira pois se houver dados digitados na tabela
@@ -231,6 +234,7 @@ Partial Public Class PLanoCOntaIntens
                 Me.RotinasDll.Comando.Connection.Open()
                 Me.RotinasDll.Comando.ExecuteReader()
                 Me.ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
+                ExcluiRegistro = True
 
             Catch ex As Exception
                 Me.ClientScripts.ClientAlert("ERRO Exclusão : " + ex.Message)
@@ -244,7 +248,7 @@ Partial Public Class PLanoCOntaIntens
 
         End If
 
-    End Sub
+    End Function
     Public Sub PopulaList()
         'combo
         Me.RotinasDll.ShowList("SELECT clscodigo , clsdescricao FROM classificacao ORDER BY clsdescricao", _
@@ -252,6 +256,7 @@ Partial Public Class PLanoCOntaIntens
         Me.RotinasDll.InserirList(Me.lstClsDescricao, "Selecione uma opção", 0)
         Me.lstClsDescricao.SelectedValue = 0
 
+        Me.lstTicDescricao.Items.Clear()
         Me.RotinasDll.InserirList(Me.lstTicDescricao, "Selecione a Classificação", 0)
         Me.lstTicDescricao.SelectedValue = 0
 

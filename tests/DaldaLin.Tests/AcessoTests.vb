@@ -14,7 +14,7 @@ Public Class AcessoTests
     End Sub
 
     Private Shared Sub IncluirUsuario(ByVal n As Navegador, ByVal login As String, ByVal perfil As String)
-        Incluir(n, "CadAcessoUsuario.aspx", "edtUsuLogin", login, "edtUsuNome", "Nome " & login, "edtNewSenha", "s" & login, "lstPerCodigo", perfil)
+        Incluir(n, "CadAcessoUsuario.aspx", "edtUsuLogin", login, "edtUsuNome", "Nome " & login, "edtNewSenha", "s&" & login, "lstPerCodigo", perfil)
     End Sub
 
     ' On CadAcesso: shows the profile's screens of module ACE, then edits the row of tela with the five flags.
@@ -66,13 +66,14 @@ Public Class AcessoTests
         IncluirUsuario(n, login, codigo)
         n.Evento("lnkDgConsulta")
         n.Evento(Link(n, login, "Selecionar"))
+        Assert.DoesNotContain("s&" & login, WebUtility.HtmlDecode(n.Html) & Text.Encoding.UTF8.GetString(Convert.FromBase64String(n.Valor("__VIEWSTATE"))))
         Assert.Equal(codigo, n.Valor("lstPerCodigo"))
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtUsuNome", "Outro " & login)
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Contains("Outro " & login, n.Html)
         Dim usuario As New Navegador
-        usuario.Entrar(login, "s" & login)
+        usuario.Entrar(login, "s&" & login)
         Assert.EndsWith("principal.aspx", usuario.Url.AbsolutePath.ToLower())
         n.Evento(Link(n, login, "Selecionar"))
         n.Enviar("btnExcluir")
@@ -122,7 +123,7 @@ Public Class AcessoTests
         n.Enviar("btnSalvar")
         EditarTela(n, codigo, "cadacessoperfil", "FTTTT")
         Dim usuario As New Navegador
-        usuario.Entrar(login, "s" & login)
+        usuario.Entrar(login, "s&" & login)
         usuario.Abrir("CadAcessoPerfil.aspx")
         Assert.True(usuario.Desabilitado("btnIncluir"))
         EditarTela(n, codigo, "cadacessoperfil", "TTTTT")

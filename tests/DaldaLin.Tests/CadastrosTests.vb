@@ -20,6 +20,10 @@ Public Class CadastrosTests
         Assert.Equal(nome, n.Valor(campo))
         Assert.True(n.Desabilitado(campo))
         n.Enviar("btnAlterar")
+        If pagina <> "CadTipoFuncionario.aspx" Then ' a text too long for its column fails the save and stays in the field
+            n.Enviar("btnSalvar", campo, nome & New String("x"c, 100))
+            Assert.Equal(nome & New String("x"c, 100), n.Valor(campo))
+        End If
         n.Enviar("btnSalvar", campo, nome & " alt")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Contains("<td>" & nome & " alt</td>", n.Html)
@@ -28,6 +32,7 @@ Public Class CadastrosTests
 
     Private Shared Sub Excluir(ByVal n As Navegador, ByVal nome As String)
         Clicar(n, nome)
+        Assert.False(n.Desabilitado("btnExcluir"))
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         Assert.DoesNotContain("<td>" & nome & "</td>", n.Html)
@@ -35,14 +40,16 @@ Public Class CadastrosTests
 
     <Fact>
     Public Sub Banco()
-        IncluirAbrirAlterar("CadBanco.aspx", "edtBcnDescricao", Unico("Banco "))
+        Dim nome = Unico("Banco ")
+        Excluir(IncluirAbrirAlterar("CadBanco.aspx", "edtBcnDescricao", nome), nome & " alt")
     End Sub
 
     <Fact>
     Public Sub Agencia()
         Dim banco = Unico("Banco ")
         Dim bcn = Codigo(Incluir("CadBanco.aspx", "edtBcnDescricao", banco), banco)
-        IncluirAbrirAlterar("CadAgencia.aspx", "edtAgeDescricao", Unico("Agencia "), "lstBcnCodigo", bcn)
+        Dim nome = Unico("Agencia ")
+        Excluir(IncluirAbrirAlterar("CadAgencia.aspx", "edtAgeDescricao", nome, "lstBcnCodigo", bcn), nome & " alt")
     End Sub
 
     <Fact>
@@ -50,7 +57,13 @@ Public Class CadastrosTests
         Dim banco = Unico("Banco "), agencia = Unico("Agencia ")
         Dim bcn = Codigo(Incluir("CadBanco.aspx", "edtBcnDescricao", banco), banco)
         Dim age = Codigo(Incluir("CadAgencia.aspx", "edtAgeDescricao", agencia, "lstBcnCodigo", bcn), agencia)
-        IncluirAbrirAlterar("cadContaBanco.aspx", "edtCbcDescricao", Unico("Conta "), "lstageCodigo", age, "lsttcocodigo", "2")
+        Dim nome = Unico("Conta ")
+        Dim n = IncluirAbrirAlterar("cadContaBanco.aspx", "edtCbcDescricao", nome, "lstageCodigo", age, "lsttcocodigo", "2")
+        Clicar(n, nome & " alt")
+        Assert.False(n.Desabilitado("btnExcluir"))
+        n.Enviar("btnExcluir")
+        Assert.Contains("O Registro foi Marcado como Inativo com sucesso!", n.Alertas())
+        Assert.Contains("<td>I</td>", Linha(n, nome & " alt"))
     End Sub
 
     <Fact>
@@ -70,17 +83,28 @@ Public Class CadastrosTests
 
     <Fact>
     Public Sub Classificacao()
-        IncluirAbrirAlterar("CadClassificacao.aspx", "edtClsDescricao", Unico("Classificacao "))
+        Dim nome = Unico("Classificacao "), longo = nome & New String("x"c, 60)
+        Dim n = IncluirAbrirAlterar("CadClassificacao.aspx", "edtClsDescricao", nome)
+        Excluir(n, nome & " alt")
+        n.Enviar("btnIncluir")
+        n.Enviar("btnSalvar", "edtClsDescricao", longo)
+        Assert.Equal(longo, n.Valor("edtClsDescricao"))
     End Sub
 
     <Fact>
     Public Sub DescricaoTitulo()
-        IncluirAbrirAlterar("CadDescricaoTitulo.aspx", "edtTicDescricao", Unico("Titulo "), "lstClsCodigo", "1")
+        Dim nome = Unico("Titulo ")
+        Dim n = IncluirAbrirAlterar("CadDescricaoTitulo.aspx", "edtTicDescricao", nome, "lstClsCodigo", "1", "rdbFlagSituacao", "I")
+        n.Abrir("CadDescricaoTitulo.aspx")
+        Clicar(n, nome & " alt")
+        Assert.Equal("I", n.Valor("rdbFlagSituacao"))
+        Excluir(n, nome & " alt")
     End Sub
 
     <Fact>
     Public Sub TipoEndereco()
-        IncluirAbrirAlterar("CadTipoEndereco.aspx", "edtTenDescricao", Unico("Endereco "))
+        Dim nome = Unico("Endereco ")
+        Excluir(IncluirAbrirAlterar("CadTipoEndereco.aspx", "edtTenDescricao", nome), nome & " alt")
     End Sub
 
     <Fact>
@@ -95,6 +119,9 @@ Public Class CadastrosTests
         Dim n = IncluirAbrirAlterar("cadCurso.aspx", "edtDescricao", nome, "edtCargaHoraria", "40", "rdbCurFlagSituacao", "I")
         Assert.Contains("<td>" & nome & " alt</td><td>40</td><td>" & DateTime.Now.ToString("dd/MM/yyyy") & "</td>", n.Html)
         Excluir(n, nome & " alt")
+        n.Enviar("btnIncluir")
+        n.Enviar("btnSalvar", "edtDescricao", nome, "edtCargaHoraria", "abc")
+        Assert.Equal("abc", n.Valor("edtCargaHoraria"))
     End Sub
 
     <Fact>

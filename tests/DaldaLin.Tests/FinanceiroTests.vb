@@ -48,9 +48,11 @@ Public Class FinanceiroTests
     Public Sub AlterarTitulo(ByVal pagina As String)
         Dim n As New Navegador
         Dim t = NovoTitulo(n, pagina)
+        n.Enviar("btnAlterar")
+        n.Enviar("btnSalvar", "edtRecDtCancelamento", "20/03/2031")
         n.Abrir(pagina & "?MOVCodigo=" & t(0))
         n.Enviar("btnAlterar")
-        n.Enviar("btnSalvar", "edtRecVlrTotalRecebido", "175,25", "edtRecDtCancelamento", "20/03/2031")
+        n.Enviar("btnSalvar", "edtRecVlrTotalRecebido", "175,25")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         n.Abrir(pagina & "?MOVCodigo=" & t(0))
         Assert.Equal("175,2500", n.Valor("edtRecVlrTotalRecebido"))
@@ -86,6 +88,9 @@ Public Class FinanceiroTests
         n.Enviar("Button1", "lsttipomovimento", "1", "lstPesConta", t(1))
         n.Enviar("btnalterargrid")
         Dim campo = Function(id As String) Regex.Match(n.Html, "name=""([^""]*" & id & ")""").Groups(1).Value
+        n.Enviar("btnSalvarGrid", campo("edtgriddtpag"), "31/02/2031", campo("edtgriddtconc"), "12/03/2031")
+        Assert.Contains("Verifique os seguintes : " & vbLf & t(0) & vbLf, n.Alertas())
+        n.Enviar("btnalterargrid")
         n.Enviar("btnSalvarGrid", campo("edtgriddtpag"), "11/03/2031", campo("edtgriddtconc"), "12/03/2031", campo("lstgriddtpag"), "S")
         Assert.Contains("TODOS OS TITULOS COM DATA PAGAMENTO E DATA CONCILIAÇÃO FORAM BAIXADOS COM SUCESSO!", n.Alertas())
         Assert.Matches("11/03/2031.*12/03/2031.*>S<", Linha(n, t(0)))
@@ -110,6 +115,9 @@ Public Class FinanceiroTests
         Assert.Contains("Arquivo nota.txt Salvo com sucesso !!!", n.Alertas())
         Assert.Contains(">Nota fiscal<", Linha(n, m & "/nota.txt"))
         Assert.Equal("Nota " & m, n.Abrir(n.Valor("edtPathPreview")))
+        n.Abrir("Digitalizar.aspx?movcodigo=" & m)
+        n.EnviarArquivo("btnArmazenar", "filUpload", "nota.exe", Text.Encoding.UTF8.GetBytes("Nota " & m), "edtOpeCaminho", "nota.exe", "edtExtensao", "txt", "edtdescricao", "Nota fiscal")
+        Assert.Equal("", Linha(n, m & "/nota.exe"))
     End Sub
 
     <Fact>
@@ -127,6 +135,10 @@ Public Class FinanceiroTests
     Public Sub ExcluirArquivo()
         Dim n As New Navegador
         Dim m = NovoArquivo(n)
+        n.Enviar("btnIncluir")
+        Clicar(n, m & "/nota.txt")
+        n.EnviarArquivo("btnArmazenar", "filUpload", "nota2.txt", {}, "edtExtensao", "txt", "edtdescricao", New String("x"c, 101))
+        n.Abrir("Digitalizar.aspx?movcodigo=" & m)
         Clicar(n, m & "/nota.txt")
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())

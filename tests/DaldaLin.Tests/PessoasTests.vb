@@ -15,6 +15,8 @@ Public Class PessoasTests
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
         n.Abrir("cadaluno.aspx?aluCodigo=" & codigo)
         Assert.Contains("Cliente Não Encontrado", n.Alertas())
+        n.Abrir("cadaluno.aspx?aluCodigo=1<2")
+        Assert.Equal("1&lt;2", Rotulo(n, "lblAluCodigo"))
     End Sub
 
     <Fact>
@@ -62,13 +64,17 @@ Public Class PessoasTests
     Public Sub EnderecoAlunoIncluirAlterarExcluir()
         Dim n As New Navegador
         n.Entrar()
-        Dim codigo = NovoAluno(n, Unico("Aluno ")), rua = Unico("Rua ")
+        Dim codigo = NovoAluno(n, Unico("Aluno ")), rua = Unico("Rua "), tipo = Unico("Tipo ")
+        Incluir(n, "CadTipoEndereco.aspx", "edtTenDescricao", tipo)
+        Dim codigoTipo = Dados.Codigo(n, tipo)
         n.Abrir("cadEnderecoAluno.aspx?alucodigo=" & codigo)
         n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtEndCEP", "01000-000", "edtEndRua", rua, "edtEndCidade", "São Paulo")
+        n.Enviar("btnSalvar", "edtEndCEP", "01000-000", "edtEndRua", rua, "edtEndCidade", "São Paulo", "lstTenCodigo", codigoTipo, "rdbFlagSituacao", "I")
         Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
+        n.Abrir("cadEnderecoAluno.aspx?alucodigo=" & codigo)
         Clicar(n, rua)
         Assert.Equal("São Paulo", n.Valor("edtEndCidade"))
+        Assert.Equal({codigoTipo, "I"}, {n.Valor("lstTenCodigo"), n.Valor("rdbFlagSituacao")})
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtEndRua", rua & " B")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
@@ -87,8 +93,11 @@ Public Class PessoasTests
         Assert.Equal(m(1), n.Valor("lstTurCodigo"))
         Assert.Equal(m(2), n.Valor("lstConta"))
         n.Enviar("btnAlterar")
+        n.Enviar("btnSalvar", "edtRecVlrTotalRecebido", "abc")
+        Assert.Equal("abc", n.Valor("edtRecVlrTotalRecebido"))
         n.Enviar("btnSalvar", "edtRecVlrTotalRecebido", "200,00")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
+        Assert.Equal("0", n.Valor("lstTurCodigo"))
         Clicar(n, "200,00")
         n.Enviar("btnExcluir")
         Assert.Contains("O Registro foi Excluído com sucesso!", n.Alertas())
@@ -97,6 +106,9 @@ Public Class PessoasTests
         n.Abrir("CadAReceber.aspx")
         Pesquisar(n, m(2))
         Assert.Equal("", Linha(n, "10/02/2025"))
+        n.Abrir("cadalututurma.aspx")
+        n.Evento("edtalucodigo", "", "edtalucodigo", "abc")
+        Assert.Contains("Informe o codigo do aluno que você deseja visualizar a matricula e pressione TAB !", n.Alertas())
     End Sub
 
     <Fact>
@@ -105,12 +117,17 @@ Public Class PessoasTests
         n.Enviar("btnPagamento")
         Clicar(n, "150,50")
         n.Enviar("btnAlterar")
+        n.Enviar("btnSalvar", "lbldtpag", "31/02/2025", "edtRecVlrTotalRecebido", "160,00")
+        Assert.Equal("160,00", n.Valor("edtRecVlrTotalRecebido"))
         n.Enviar("btnSalvar", "lblpgtefetuado", "S", "lbldtpag", "11/02/2025", "edtRecVlrTotalRecebido", "160,00")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Matches("<td>160,00</td><td>10/02/2025</td><td>S</td>", n.Html)
         Clicar(n, "160,00")
         Assert.Equal("11/02/2025", n.Valor("lbldtpag"))
         Assert.Contains("Pagamento já efetuado.", n.Html)
+        n.Abrir("cadRecBoleto.aspx")
+        n.Evento("edtalucodigo", "", "edtalucodigo", "abc")
+        Assert.Contains("Informe o codigo do aluno que você deseja visualizar a matricula e pressione TAB !", n.Alertas())
     End Sub
 
     <Fact>
@@ -122,8 +139,8 @@ Public Class PessoasTests
         Assert.True(n.Desabilitado("btnIncluir") AndAlso n.Desabilitado("btnAluno"))
         Assert.False(n.Desabilitado("btnSalvar"))
         n.Enviar("btnExcluir")
-        Assert.True(n.Desabilitado("edtEndObs") AndAlso n.Desabilitado("btnSalvar") AndAlso n.Desabilitado("btnEndereco"))
-        Assert.False(n.Desabilitado("btnIncluir") OrElse n.Desabilitado("btnAluno"))
+        Assert.True(n.Desabilitado("edtEndObs") AndAlso n.Desabilitado("btnSalvar"))
+        Assert.False(n.Desabilitado("btnIncluir") OrElse n.Desabilitado("btnAluno") OrElse n.Desabilitado("btnEndereco"))
         n.Enviar("btnCancelar")
         Assert.False(n.Desabilitado("edtEndObs"))
     End Sub
@@ -137,6 +154,8 @@ Public Class PessoasTests
         Clicar(n, func)
         Assert.Equal("02/03/2024", n.Valor("edtFunDataAdmissao"))
         n.Enviar("btnAlterar")
+        n.Enviar("btnSalvar", "edtFunFuncao", New String("x"c, 61))
+        Assert.False(n.Desabilitado("edtFunFuncao"))
         n.Enviar("btnSalvar", "edtFunFuncao", "Gerente")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Matches(Regex.Escape(func) & "</td><td>[^<]*</td><td>Gerente<", n.Html)
@@ -163,6 +182,10 @@ Public Class PessoasTests
         n.Enviar("btnSalvar", "edtFunFuncao", "Gerente")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Matches(Regex.Escape(func) & "</td><td>" & tipo & "</td><td>Gerente<", n.Html)
+        n.Abrir("CadFuncionario.aspx?FunCodigo=1<2")
+        Assert.Equal("1&lt;2", Rotulo(n, "lblalucodigo"))
+        n.Abrir("cadFuncionarioEndereco.aspx?FunCodigo=1<2")
+        Assert.Equal("1&lt;2", Rotulo(n, "LBLALUCODIGO"))
     End Sub
 
     ' cadfuncionariomenu.aspx's Endereço button posts to the employee-address page with no code, and
@@ -185,13 +208,17 @@ Public Class PessoasTests
     Public Sub EnderecoFuncionarioIncluirAlterarExcluir()
         Dim n As New Navegador
         n.Entrar()
-        Dim codigo = NovoFuncionario(n), rua = Unico("Rua ")
+        Dim rua = Unico("Rua "), tipo = Unico("Tipo ")
+        Incluir(n, "CadTipoEndereco.aspx", "edtTenDescricao", tipo)
+        Dim codigoTipo = Dados.Codigo(n, tipo), codigo = NovoFuncionario(n)
         n.Enviar("btnEndereco")
         Assert.Equal(codigo, Rotulo(n, "LBLALUCODIGO"))
         n.Enviar("btnIncluir")
-        n.Enviar("btnSalvar", "edtEndCEP", "02000-000", "edtEndRua", rua)
+        n.Enviar("btnSalvar", "edtEndCEP", "02000-000", "edtEndRua", rua, "lstTenCodigo", codigoTipo, "rdbFlagSituacao", "I")
         Assert.Contains("O Registro foi Incluído com sucesso!", n.Alertas())
+        n.Abrir("cadFuncionarioEndereco.aspx?FunCodigo=" & codigo)
         Clicar(n, rua)
+        Assert.Equal({codigoTipo, "I"}, {n.Valor("lstTenCodigo"), n.Valor("rdbFlagSituacao")})
         n.Enviar("btnAlterar")
         n.Enviar("btnSalvar", "edtEndCidade", "Campinas")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())

@@ -48,6 +48,8 @@ Public Class PlanoContaTests
         Assert.Equal(descricao, n.Valor("edtDescricao"))
         Assert.Equal("2031", n.Valor("edtanovigencia"))
         Assert.False(n.Desabilitado("BtnItens"))
+        n.Abrir("PlanoConta.aspx?PLCCodigo=1 < 2")
+        Assert.Contains(">1 &lt; 2<", n.Html)
     End Sub
 
     <Fact>
@@ -56,7 +58,9 @@ Public Class PlanoContaTests
         Dim codigo = NovoPlano(n, Unico("Plano "))
         n.Abrir("PlanoConta.aspx?PLCCodigo=" & codigo)
         n.Enviar("btnAlterar")
-        n.Enviar("btnSalvar", "edtDescricao", "Alterado " & codigo)
+        n.Enviar("btnSalvar", "edtanovigencia", "abc")
+        Assert.False(n.Desabilitado("edtanovigencia"))
+        n.Enviar("btnSalvar", "edtDescricao", "Alterado " & codigo, "edtanovigencia", "2031")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         n.Abrir("PlanoConta.aspx?PLCCodigo=" & codigo)
         Assert.Equal("Alterado " & codigo, n.Valor("edtDescricao"))
@@ -80,6 +84,8 @@ Public Class PlanoContaTests
         n.Enviar("BtnItens")
         Assert.EndsWith("planoconta_item.aspx", n.Url.AbsolutePath)
         Assert.Equal(codigo, Rotulo(n, "lblplccodigo"))
+        n.Abrir("planoconta_item.aspx?plcCodigo=1 < 2")
+        Assert.Contains(">1 &lt; 2<", n.Html)
     End Sub
 
     <Fact>
@@ -89,7 +95,7 @@ Public Class PlanoContaTests
         n.Abrir("PlanoConta.aspx")
         n.Enviar("btnIncluir")
         n.Enviar("btnSalvar", "edtanovigencia", ano, "edtObservacoes", "Obs")
-        Assert.Contains("Atenção! Verifique o(s) seguinte(s) campo(s): " & vbLf & "Descricao / Nome do Plano de contas" & vbLf & "Conta" & vbLf, n.Alertas())
+        Assert.Contains("Atenção! Verifique o(s) seguinte(s) campo(s): " & vbLf & "Descricao / Nome do Plano de contas" & vbLf & "Dia para Vencimento" & vbLf & "Conta" & vbLf, n.Alertas())
         n.Abrir("PlanoConta.aspx")
         n.Enviar("btnPesquisar")
         n.Enviar("Button1", "edtpesano", ano)
@@ -112,6 +118,8 @@ Public Class PlanoContaTests
         NovoItem(n)
         Clicar(n, "Taxa de Matrícula")
         n.Enviar("btnAlterar")
+        n.Enviar("btnSalvar", "edtVlrTotal", "abc")
+        Assert.Equal("abc", n.Valor("edtVlrTotal"))
         n.Enviar("btnSalvar", "edtVlrTotal", "200,25")
         Assert.Contains("O Registro foi Alterado com sucesso!", n.Alertas())
         Assert.Contains(">200,25<", n.Html)
