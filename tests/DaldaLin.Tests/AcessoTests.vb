@@ -119,7 +119,7 @@ Public Class AcessoTests
         IncluirUsuario(n, login, codigo)
         n.Abrir("CadAcesso.aspx")
         n.Evento("lstperfil", "", "lstperfil", codigo)
-        n.Evento("chkPermitirTodas", "", "chkPermitirTodas", "on")
+        n.Evento("chkIncluirTelas", "", "chkIncluirTelas", "on")
         n.Enviar("btnSalvar")
         EditarTela(n, codigo, "cadacessoperfil", "FTTTT")
         Dim usuario As New Navegador
