@@ -1,5 +1,5 @@
 -- DaldaLin database schema (MariaDB 10.11, lower_case_table_names=1, behind the SQL Server stand-in).
--- Loaded first into a fresh database `daldalin`; notes/database.md §3 is the source of the table list.
+-- Loaded first into a fresh database `daldalin`.
 --
 -- Modules (sgfuncao.ModCodigo; the CadAcesso "módulo" dropdown uses these values):
 --   ACE  Controle de Acesso   cadacesso, cadacessomenu, cadacessoperfil, cadacessousuario

@@ -1,4 +1,4 @@
--- stpWebLogon (Login.aspx.vb:80-90): reads @usulogin / @ususenha (also accepts @Usuario / @Senha) and returns the
+-- stpWebLogon (Login.aspx.vb): reads @usulogin / @ususenha (also accepts @Usuario / @Senha) and returns the
 -- user's profile description as PerDescricao; no row when login or password do not match (trailing blanks and
 -- case ignored).
 DELIMITER //

@@ -1,5 +1,5 @@
 -- Access control: profiles (CadAcessoPerfil), users (CadAcessoUsuario), screen permissions (CadAcesso).
--- notes/database.md §1.1 #3-#10. @FunCodigo on sgacesso is a module code (all its screens) or a screen code.
+-- @FunCodigo on sgacesso is a module code (all its screens) or a screen code.
 DELIMITER //
 CREATE OR REPLACE PROCEDURE stpWebMostraSgPerfil()
 BEGIN
@@ -28,7 +28,7 @@ BEGIN
   DELETE FROM sgperfil WHERE PerCodigo = vPer;
 END //
 
--- Grid cells 1-4: login, name, an empty hidden cell, profile description (CadAcessoUsuario.aspx.vb:297-301).
+-- Grid cells 1-4: login, name, an empty hidden cell, profile description (CadAcessoUsuario.aspx.vb).
 CREATE OR REPLACE PROCEDURE stpWebMostraSgUsuario()
 BEGIN
   SELECT u.UsuLogin, u.UsuNome, COALESCE(p.PerDescricao, '') AS PerDescricao

@@ -1,5 +1,5 @@
--- Registers (issue 5): banks, agencies, bank accounts, classifications, title descriptions, address and employee
--- types, courses, classes. Grids: key in column 0 (notes/database.md §4). Saves return one row with Codigo.
+-- Registers: banks, agencies, bank accounts, classifications, title descriptions, address and employee
+-- types, courses, classes. Grids: key in column 0. Saves return one row with Codigo.
 DELIMITER //
 CREATE OR REPLACE PROCEDURE StpWebMostraBancoDataGrid() BEGIN
   SELECT BcnCodigo, BcnDescricao FROM banco ORDER BY BcnCodigo;

@@ -1,4 +1,4 @@
--- Plano de contas and its items (PlanoConta.aspx.vb, planoconta_item.aspx.vb; notes/database.md §1.8 #73-#80).
+-- Plano de contas and its items (PlanoConta.aspx.vb, planoconta_item.aspx.vb).
 DELIMITER //
 -- Search grid: cell 0 = PlcCodigo. Description contains @Descricao; months within @MesIni..@MesFim; year = @Ano;
 -- @conta / @Tipomov 0 = all.

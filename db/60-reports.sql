@@ -1,4 +1,4 @@
--- Report procedures (CrystalExport runs them with the page's parameters; notes/database.md §1.9). Read-only.
+-- Report procedures (CrystalExport runs them with the page's parameters). Read-only.
 -- Money columns are signed: receipts (tmo 1) positive, payments (tmo 2) negative. 0 in a code parameter = all.
 DELIMITER //
 

@@ -2,7 +2,7 @@
 -- RelBalanceteAnual. An account's balance counts the paid (MovFlagBaixa 'S'), active movements: receipts (TmoCodigo 1)
 -- add, payments (2) subtract, each worth MovValor + MovVlrJuros + MovVlrEncargos - MovVlrDesconto.
 DELIMITER //
--- stpWebLogin (index.aspx.vb:41-48): one row, Autentica 'S' when @login / @senha match a user, else 'N'.
+-- stpWebLogin (index.aspx.vb): one row, Autentica 'S' when @login / @senha match a user, else 'N'.
 CREATE OR REPLACE PROCEDURE stpWebLogin()
 BEGIN
   DECLARE vLogin VARCHAR(100) CHARACTER SET utf8mb4 COLLATE utf8mb4_general_ci DEFAULT TRIM(COALESCE(@login, ''));
@@ -11,7 +11,7 @@ BEGIN
    WHERE TRIM(UsuLogin) = vLogin AND TRIM(UsuSenha) = vSenha AND vLogin <> '';
 END //
 
--- StpmobileContabanco (index.aspx.vb:81-90): each active account with its code (typed in the annual balance) and balance.
+-- StpmobileContabanco (index.aspx.vb): each active account with its code (typed in the annual balance) and balance.
 CREATE OR REPLACE PROCEDURE StpmobileContabanco()
 BEGIN
   SELECT cb.CbcCodigo AS Codigo, CONCAT(bc.BcnDescricao, ' ', ag.AgeDescricao, ' ', cb.CbcDescricao) AS Conta,
@@ -23,7 +23,7 @@ BEGIN
    ORDER BY Conta;
 END //
 
--- StpWebRelBalanceteAnual (index.aspx.vb:116-127, RelBalanceteAnual.aspx.vb:94-96): for year @Ano and account @Conta
+-- StpWebRelBalanceteAnual (index.aspx.vb, RelBalanceteAnual.aspx.vb): for year @Ano and account @Conta
 -- (0 = all), per month the receipts and payments paid in it and the balance at its end.
 CREATE OR REPLACE PROCEDURE StpWebRelBalanceteAnual()
 BEGIN

@@ -1,4 +1,4 @@
-' Registers (issue 5): banks, agencies, accounts, account types, classifications, title descriptions, address and
+' Registers: banks, agencies, accounts, account types, classifications, title descriptions, address and
 ' employee types, courses and classes. Each page: include, find it in the grid, open it, change it (delete where enabled).
 Public Class CadastrosTests
     ' Signs in, then Dados.Incluir.
