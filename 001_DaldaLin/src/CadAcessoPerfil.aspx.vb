@@ -250,9 +250,8 @@ Public Class CadAcessoPerfil
             ClientScripts.ClientAlert(ex.Message)
             botoesCadastro() 'DISABLE
         End Try
-        ' ConnectionState.Open is 1 and CStr of the enum gives "1", so this closes the connection
-        ' only when it is open. It runs after the Try, whether or not the call failed.
-        If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
+        ' This closes the connection only when it is open. It runs after the Try, whether or not the call failed.
+        If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
             RotinasDll.Comando.Connection.Close()
         End If
     End Function
@@ -273,7 +272,7 @@ Public Class CadAcessoPerfil
         Else
             ClientScripts.ClientAlert("Registro não selecionado!")
         End If
-        If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
+        If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
             RotinasDll.Comando.Connection.Close()
         End If
     End Function
@@ -294,7 +293,7 @@ Public Class CadAcessoPerfil
                 ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
             End Try
-            If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 RotinasDll.Comando.Connection.Close()
             End If
         End If

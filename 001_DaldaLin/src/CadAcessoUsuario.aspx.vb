@@ -236,7 +236,7 @@ Public Class CadAcessoUsuario
             ClientScripts.ClientAlert(ex.Message)
             botoesCadastro()
         End Try
-        If RotinasDll.Comando.Connection.State = 1 Then
+        If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
             RotinasDll.Comando.Connection.Close()
         End If
         If GravaRegistro Then
@@ -265,7 +265,7 @@ Public Class CadAcessoUsuario
         Else
             ClientScripts.ClientAlert("Registro não selecionado!")
         End If
-        If RotinasDll.Comando.Connection.State = 1 Then
+        If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
             RotinasDll.Comando.Connection.Close()
         End If
         botoesCadastro()
@@ -288,7 +288,7 @@ Public Class CadAcessoUsuario
                 BotoesErro()
             End Try
 
-            If RotinasDll.Comando.Connection.State = 1 Then
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 RotinasDll.Comando.Connection.Close()
             End If
         End If

@@ -263,8 +263,8 @@ Public Class CadBanco
 				Call BotoesErro()
 
 			End Try
-			' A value of 1 is ConnectionState.Open. Close is called only when Open succeeded.
-			If RotinasDll.Comando.Connection.State = 1 Then
+			' Close is called only when Open succeeded.
+			If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
 				RotinasDll.Comando.Connection.Close()
 			End If
 		End If

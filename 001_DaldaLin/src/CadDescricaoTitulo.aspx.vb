@@ -325,7 +325,7 @@ Public Class CadDescricaoTitulo
             End Try
 
             'Caso a conexão não esteja fechada, fecha a conexão com a base
-            If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 RotinasDll.Comando.Connection.Close()
             End If
         End If

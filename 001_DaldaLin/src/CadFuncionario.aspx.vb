@@ -429,7 +429,7 @@ Public Class CadFuncionario
                 ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
             End Try
-            If CStr(RotinasDll.Comando.Connection.State) = 1 Then
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 RotinasDll.Comando.Connection.Close()
             End If
         End If

@@ -253,9 +253,8 @@ Public Class CadTipoEndereco
             Me.ClientScripts.ClientAlert(ex.Message)
             BotoesErro()
         End Try
-        ' ConnectionState.Open is 1, so the connection is closed only when Open succeeded, after
-        ' DataBind has already read the reader.
-        If ((CStr(RotinasDll.Comando.Connection.State)) = 1) Then
+        ' The connection is closed only when Open succeeded, after DataBind has already read the reader.
+        If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
             RotinasDll.Comando.Connection.Close()
         End If
       End If

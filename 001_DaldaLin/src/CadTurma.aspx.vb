@@ -268,9 +268,8 @@ Public Class CadTurma
                 ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
             End Try
-            ' 1 is ConnectionState.Open. Close is only called when Open succeeded, because a
-            ' failed Open leaves the connection closed.
-            If CStr(RotinasDll.Comando.Connection.State) = 1 Then
+            ' Close is only called when Open succeeded, because a failed Open leaves the connection closed.
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 RotinasDll.Comando.Connection.Close()
             End If
         End If

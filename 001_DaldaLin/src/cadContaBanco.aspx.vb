@@ -314,9 +314,8 @@ Public Class CadContaBanco
                 ClientScripts.ClientAlert(err.Message)
                 BotoesErro()
             End Try
-            ' A State of 1 is ConnectionState.Open. The connection is closed only if Open
-            ' succeeded.
-            If RotinasDll.comando.Connection.State = 1 Then
+            ' The connection is closed only if Open succeeded.
+            If RotinasDll.comando.Connection.State = ConnectionState.Open Then
                 RotinasDll.comando.Connection.Close()
             End If
         End If

@@ -389,8 +389,7 @@ Public Class CadRecBoleto
                 ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
             End Try
-            'decisao técnica - aqui usar um valor numérico como teste.
-            If CDbl(CStr(RotinasDll.Comando.Connection.State)) = 1 Then
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 'Fecha conexão aberta acima.
                 RotinasDll.Comando.Connection.Close()
             End If

@@ -405,7 +405,7 @@ Partial Public Class PLanoCOntaIntens
                 Me.ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
             End Try
-            If CType(RotinasDll.Comando.Connection.State, String) = ConnectionState.Open Then
+            If RotinasDll.Comando.Connection.State = ConnectionState.Open Then
                 Me.RotinasDll.Comando.Connection.Close()
 
             End If
