@@ -375,7 +375,7 @@ Public Class CadAReceber
     End Function
 
     Function ExcluiRegistro() As Boolean
-        If ((Not RTrim(lstTicDescricao.SelectedValue) = "") And (RTrim(Not lstTicDescricao.SelectedValue = "0"))) Then
+        If ((Not RTrim(lstTicDescricao.SelectedValue) = "") And (Not lstTicDescricao.SelectedValue = "0")) Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiContaaPagar", "StoredProcedure")
             RotinasDll.AddValue("@movCodigo", edtMovCodigo.Value, SqlDbType.Int)

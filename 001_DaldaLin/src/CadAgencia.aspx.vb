@@ -229,7 +229,7 @@ Public Class CadAgencia
     End Function
 
     Function ExcluiRegistro() As Boolean
-        If (RTrim(lblageCodigo.Text) <> "") And RTrim((lblageCodigo.Text <> "0")) Then
+        If (RTrim(lblageCodigo.Text) <> "") And lblageCodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiBanco", "StoredProcedure")
             RotinasDll.AddValue("@AgeCodigo", lblageCodigo.Text, SqlDbType.Int)
             Try

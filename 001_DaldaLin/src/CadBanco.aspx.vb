@@ -78,43 +78,43 @@ Public Class CadBanco
 	''' Idle state: only Include is enabled.
 	''' </summary>
 	Function botoesCadastro()
-		DirectCast(btnIncluir, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnAlterar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnSalvar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnCancelar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
+		btnIncluir.Enabled = True
+		btnAlterar.Enabled = False
+		btnExcluir.Enabled = False
+		btnSalvar.Enabled = False
+		btnCancelar.Enabled = False
+		btnPesquisar.Enabled = False
 	End Function
 	''' <summary>
 	''' Every button is disabled after the grid fails to load, so nothing can act on a list that
 	''' was never shown.
 	''' </summary>
 	Function BotoesErro()
-		DirectCast(btnIncluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnAlterar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnSalvar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnCancelar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
+		btnIncluir.Enabled = False
+		btnAlterar.Enabled = False
+		btnExcluir.Enabled = False
+		btnSalvar.Enabled = False
+		btnCancelar.Enabled = False
+		btnPesquisar.Enabled = False
 	End Function
 	Function BotoesAlterar()
-		DirectCast(btnIncluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnAlterar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnSalvar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnCancelar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
+		btnIncluir.Enabled = False
+		btnAlterar.Enabled = False
+		btnExcluir.Enabled = False
+		btnSalvar.Enabled = False
+		btnCancelar.Enabled = False
+		btnPesquisar.Enabled = False
 	End Function
 	''' <summary>
 	''' A row is selected: Include, Alter and Delete are enabled, and the rest are off.
 	''' </summary>
 	Function BotoesMostrar()
-		DirectCast(btnIncluir, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnAlterar, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnSalvar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnCancelar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
+		btnIncluir.Enabled = True
+		btnAlterar.Enabled = True
+		btnExcluir.Enabled = True
+		btnSalvar.Enabled = False
+		btnCancelar.Enabled = False
+		btnPesquisar.Enabled = False
 
 	End Function
 
@@ -122,12 +122,12 @@ Public Class CadBanco
 	''' Editing state: only Save and Cancel are enabled until the change is saved or dropped.
 	''' </summary>
 	Function botoesSalvar()
-		DirectCast(btnIncluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnAlterar, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnExcluir, Web.UI.WebControls.WebControl).Enabled = False
-		DirectCast(btnSalvar, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnCancelar, Web.UI.WebControls.WebControl).Enabled = True
-		DirectCast(btnPesquisar, Web.UI.WebControls.WebControl).Enabled = False
+		btnIncluir.Enabled = False
+		btnAlterar.Enabled = False
+		btnExcluir.Enabled = False
+		btnSalvar.Enabled = True
+		btnCancelar.Enabled = True
+		btnPesquisar.Enabled = False
 	End Function
 
 	Sub gotosair(ByVal obj As Object, ByVal e As EventArgs)
@@ -229,7 +229,7 @@ Public Class CadBanco
 
 	End Function
 	Function ExcluiRegistro() As Boolean
-		If RTrim(lblBcnCodigo.Text) <> "" And RTrim(lblBcnCodigo.Text <> "0") Then
+		If RTrim(lblBcnCodigo.Text) <> "" And lblBcnCodigo.Text <> "0" Then
 			RotinasDll.ExecSql("banco", "stpWebExcluiBanco", "StoredProcedure")
                RotinasDll.AddValue("@BcnCodigo", lblBcnCodigo.Text, SqlDbType.Int)
 

@@ -214,7 +214,7 @@ Public Class CadClassificacao
 
     Public Function ExcluiRegistro() As Boolean
         ' A delete runs only when a code is selected; otherwise only an alert is shown.
-        If Not (RTrim(lblClsCodigo.Text) = "") And (RTrim(Not (lblClsCodigo.Text = "0"))) Then
+        If Not (RTrim(lblClsCodigo.Text) = "") And Not (lblClsCodigo.Text = "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiClassificacao", "StoredProcedure")
             '*Cadastro
             RotinasDll.AddValue("@ClsCodigo", lblClsCodigo.Text, SqlDbType.Int)

@@ -272,7 +272,7 @@ Public Class CadDescricaoTitulo
 
         ' A record counts as selected only when the code label is neither empty nor "0". Both
         ' checks are evaluated, since And does not short-circuit.
-        If (RTrim(lbltICCodigo.Text) <> "") And CBool(RTrim(CStr(lbltICCodigo.Text <> "0"))) Then
+        If (RTrim(lbltICCodigo.Text) <> "") And lbltICCodigo.Text <> "0" Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiDescricaoTitulo", "StoredProcedure")
             RotinasDll.AddValue("@tICCodigo", lbltICCodigo.Text, System.Data.SqlDbType.Int)

@@ -385,7 +385,7 @@ Public Class CadFuncionario
     '   |                         exclui um  Aluno                                   |
     '   +----------------------------------------------------------------------------+
     Function ExcluiRegistro() As Boolean
-        If RTrim(lblalucodigo.Text) <> "" And RTrim(lblalucodigo.Text <> "0") Then
+        If RTrim(lblalucodigo.Text) <> "" And lblalucodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiFuncionario", "StoredProcedure")
             RotinasDll.AddValue("@AluCodigo", lblalucodigo.Text, SqlDbType.Int)
             Try

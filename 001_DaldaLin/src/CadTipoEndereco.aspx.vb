@@ -218,7 +218,7 @@ Public Class CadTipoEndereco
     End Function
 
     Function ExcluiRegistro() As Boolean
-        If (Not rtrim(lblTenCodigo.Text) = "" And rtrim(Not lblTenCodigo.Text = "0")) Then
+        If (Not rtrim(lblTenCodigo.Text) = "" And Not lblTenCodigo.Text = "0") Then
             RotinasDll.ExecSql("banco", "stpWebExcluiTipoEndereco", "StoredProcedure")
             RotinasDll.AddValue("@TenCodigo", lblTenCodigo.Text, SqlDbType.Int)
             Try

@@ -201,7 +201,7 @@ Public Class CadTipoFuncionario
     Public Sub ExcluiRegistro()
         ' A blank label, or one holding "0", means no row is selected. LimpaTela writes " ", which
         ' RTrim turns into blank.
-        If RTrim(lblTfuCodigo.Text) <> "" And RTrim(lblTfuCodigo.Text <> "0") Then
+        If RTrim(lblTfuCodigo.Text) <> "" And lblTfuCodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiTipoFuncionario", "StoredProcedure")
             RotinasDll.AddValue("@TfuCodigo", lblTfuCodigo.Text, SqlDbType.Int)
             Try

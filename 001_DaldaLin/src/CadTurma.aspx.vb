@@ -228,7 +228,7 @@ Public Class CadTurma
     End Function
     'rotina para excluir registro do banco
     Function ExcluiRegistro() As Boolean
-        If RTrim(lblTurCodigo.Text) <> "" And RTrim(lblTurCodigo.Text <> "0") Then
+        If RTrim(lblTurCodigo.Text) <> "" And lblTurCodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiTurma", "StoredProcedure")
             RotinasDll.AddValue("@TurCodigo", lblTurCodigo.Text, SqlDbType.Int)
             Try

@@ -352,7 +352,7 @@ Public Class PlanoConta
 
     Function ExcluiRegistro() As Boolean
 
-        If (RTrim(Me.lblPlcCodigo.Text) <> "" And RTrim(Not (Me.lblPlcCodigo.Text = "0"))) Then
+        If (RTrim(Me.lblPlcCodigo.Text) <> "" And Not (Me.lblPlcCodigo.Text = "0")) Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiPlanoConta", "StoredProcedure")
             RotinasDll.AddValue("@plcCodigo", Me.lblPlcCodigo.Text, SqlDbType.Int)

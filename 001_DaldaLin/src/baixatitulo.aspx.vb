@@ -267,24 +267,24 @@ Public Class baixatitulo
     End Function
     Sub populalistpesquisa()
         RotinasDll.ShowList("SELECT clscodigo , clsdescricao FROM classificacao ORDER BY clsdescricao", "banco", lstPesClassificacao, "clsDescricao", "clscodigo")
-        RotinasDll.InserirList(lstPesClassificacao, "Todas", CStr(0))
+        RotinasDll.InserirList(lstPesClassificacao, "Todas", 0)
         ' Setting SelectedValue needs an item with value 0 to exist, so InserirList must run
         ' first.
-        lstPesClassificacao.SelectedValue = CStr(0)
+        lstPesClassificacao.SelectedValue = 0
 
         ' This list starts with only the placeholder, since no descriptions are loaded here.
-        RotinasDll.InserirList(lstPesDescricao, "Selecione a Classificação", CStr(0))
-        lstPesDescricao.SelectedValue = CStr(0)
+        RotinasDll.InserirList(lstPesDescricao, "Selecione a Classificação", 0)
+        lstPesDescricao.SelectedValue = 0
 
         RotinasDll.ShowList("SELECT fpgcodigo , fpgdescricao FROM formapagamento ORDER BY fpgdescricao", "banco", lstFpgPesquisa, "fpgDescricao", "fpgcodigo")
-        RotinasDll.InserirList(lstFpgPesquisa, "Todas", CStr(0))
-        lstFpgPesquisa.SelectedValue = CStr(0)
+        RotinasDll.InserirList(lstFpgPesquisa, "Todas", 0)
+        lstFpgPesquisa.SelectedValue = 0
 
         ' The inner joins list only accounts that have a matching branch, bank and account type
         ' row. Each entry shows the bank, branch and account descriptions joined by spaces.
         RotinasDll.ShowList("select 'desc' =( bc.bcndescricao + ' ' + ag.agedescricao + ' ' + cb.cbcdescricao) ,'codigo' = cb.cbccodigo from contabanco cb, agencia ag, banco bc, tipocontabanco tcb where cb.agecodigo = ag.agecodigo and cb.tcocodigo = tcb.tcocodigo and ag.bcncodigo = bc.bcncodigo order by bc.bcndescricao", "banco", Me.lstPesConta, "desc", "codigo")
-        RotinasDll.InserirList(lstPesConta, "Todas", CStr(0))
-        lstPesConta.SelectedValue = CStr(0)
+        RotinasDll.InserirList(lstPesConta, "Todas", 0)
+        lstPesConta.SelectedValue = 0
 
     End Sub
 

@@ -253,7 +253,7 @@ Public Class CadContaBanco
 
     Function ExcluiRegistro() As Boolean
 
-        If RTrim(lblcbcCodigo.Text) <> "" And RTrim(lblcbcCodigo.Text <> "0") Then
+        If RTrim(lblcbcCodigo.Text) <> "" And lblcbcCodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiBanco", "StoredProcedure")
             RotinasDll.AddValue("@cbcCodigo", lblcbcCodigo.Text, SqlDbType.Int)
             Try

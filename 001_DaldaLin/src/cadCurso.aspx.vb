@@ -231,7 +231,7 @@ Public Class cadCurso
     Public Function ExcluiRegistro() As Boolean
 
         ' LimpaTela leaves a single space, so the code is trimmed before the blank test.
-        If RTrim(lblCurCodigo.Text) <> "" And RTrim(lblCurCodigo.Text <> "0") Then
+        If RTrim(lblCurCodigo.Text) <> "" And lblCurCodigo.Text <> "0" Then
             RotinasDll.execsql("banco", "stpWebExcluiCurso", "StoredProcedure")
             RotinasDll.addValue("@CurCodigo", lblCurCodigo.Text, SqlDbType.Int)
             Try

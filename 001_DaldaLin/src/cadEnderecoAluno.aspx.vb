@@ -306,7 +306,7 @@ Public Class CadEnderecoAluno
 
     Public Function ExcluiRegistro() As Boolean
 
-        If RTrim(lblendcodigo.Text) <> "" And RTrim(lblendcodigo.Text <> "0") Then
+        If RTrim(lblendcodigo.Text) <> "" And lblendcodigo.Text <> "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiEnderecoAluno", "StoredProcedure")
             RotinasDll.AddValue("@EndCodigo", lblendcodigo.Text, SqlDbType.Int)
             Try

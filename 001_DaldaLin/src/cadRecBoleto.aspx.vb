@@ -101,7 +101,7 @@ Public Class CadRecBoleto
         btnExcluir.Enabled = False
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
-        btnPesquisar.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesCadastro), 7, 1))
+        btnPesquisar.Enabled = ConvertFlag(Mid(menu.GetBotoesCadastro, 7, 1))
     End Function
     'FUNÇÃO QUE INIBE TODOS OS BOTÕES - UTILIZADO NO TRATAMENTO DE ERROS
     Function BotoesErro()
@@ -329,7 +329,7 @@ Public Class CadRecBoleto
 
     Function ExcluiRegistro() As Boolean
 
-        If RTrim(lblAltCodigo.Text) <> "" And RTrim(Not lblAltCodigo.Text = "0") Then
+        If RTrim(lblAltCodigo.Text) <> "" And Not lblAltCodigo.Text = "0" Then
             RotinasDll.ExecSql("banco", "stpWebExcluiAlunoTurma", "StoredProcedure")
             'Adiciona os parâmetros para o SP a ser executado.
             RotinasDll.AddValue("@AltCodigo", lblAltCodigo.Text, SqlDbType.Int)

@@ -492,7 +492,7 @@ Public Class CadAluno
     Function ExcluiAluno() As Boolean
 
         'deleta os dados da pessoa
-        If RTrim(lblAluCodigo.Text) <> "" And RTrim(lblAluCodigo.Text <> "0") Then
+        If RTrim(lblAluCodigo.Text) <> "" And lblAluCodigo.Text <> "0" Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiCadastro", "StoredProcedure")
             RotinasDll.AddValue("@AluCodigo", lblAluCodigo.Text, SqlDbType.Int)

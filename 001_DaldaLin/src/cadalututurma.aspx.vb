@@ -370,7 +370,7 @@ Public Class CadAluTurma
 
     Function ExcluiRegistro() As Boolean 'Exclui
         ' Deletes only a loaded enrollment; lblAltCodigo is filled when a grid row is chosen.
-        If RTrim(lblAltCodigo.Text) <> "" And RTrim(lblAltCodigo.Text <> "0") Then 'Se existir uma matrícula a ser excluída.
+        If RTrim(lblAltCodigo.Text) <> "" And lblAltCodigo.Text <> "0" Then 'Se existir uma matrícula a ser excluída.
 
             RotinasDll.execsql("banco", "stpWebExcluiAlunoTurma", "StoredProcedure")
             RotinasDll.AddValue("@AltCodigo", lblAltCodigo.Text, SqlDbType.Int)

@@ -368,7 +368,7 @@ Public Class CadAPagar
     End Function
     Function ExcluiRegistro() As Boolean
 
-        If (Not RTrim(edtMovCodigo.Value) = "") And RTrim(Not edtMovCodigo.Value = "0") Then
+        If (Not RTrim(edtMovCodigo.Value) = "") And Not edtMovCodigo.Value = "0" Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiContaaPagar", "StoredProcedure")
             RotinasDll.AddValue("@movCodigo", edtMovCodigo.Value, SqlDbType.Int)

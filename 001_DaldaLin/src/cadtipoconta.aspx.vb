@@ -74,12 +74,12 @@ Public Class CadTipoConta
     Function botoesCadastro()
         ' Mid returns "" when the string is shorter than the position asked for, and ConvertFlag
         ' reads "" as enabled. So a short flag string leaves the button on.
-        btnIncluir.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesCadastro()), 1, 1))
+        btnIncluir.Enabled = ConvertFlag(Mid(menu.GetBotoesCadastro(), 1, 1))
         btnAlterar.Enabled = False
         btnExcluir.Enabled = False
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
-        btnPesquisar.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesCadastro()), 7, 1))
+        btnPesquisar.Enabled = ConvertFlag(Mid(menu.GetBotoesCadastro(), 7, 1))
     End Function
 
     ''' <summary>
@@ -109,12 +109,12 @@ Public Class CadTipoConta
     ''' </summary>
     Function BotoesMostrar()
 
-        btnIncluir.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesMostrar()), 1, 1))
-        btnAlterar.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesMostrar()), 2, 1))
-        btnExcluir.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesMostrar()), 3, 1))
+        btnIncluir.Enabled = ConvertFlag(Mid(menu.GetBotoesMostrar(), 1, 1))
+        btnAlterar.Enabled = ConvertFlag(Mid(menu.GetBotoesMostrar(), 2, 1))
+        btnExcluir.Enabled = ConvertFlag(Mid(menu.GetBotoesMostrar(), 3, 1))
         btnSalvar.Enabled = False
         btnCancelar.Enabled = False
-        btnPesquisar.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesMostrar()), 7, 1))
+        btnPesquisar.Enabled = ConvertFlag(Mid(menu.GetBotoesMostrar(), 7, 1))
     End Function
 
     ''' <summary>
@@ -125,8 +125,8 @@ Public Class CadTipoConta
         btnIncluir.Enabled = False
         btnAlterar.Enabled = False
         btnExcluir.Enabled = False
-        btnSalvar.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesSalvar()), 4, 1))
-        btnCancelar.Enabled = ConvertFlag(Mid(CStr(menu.GetBotoesSalvar()), 5, 1))
+        btnSalvar.Enabled = ConvertFlag(Mid(menu.GetBotoesSalvar(), 4, 1))
+        btnCancelar.Enabled = ConvertFlag(Mid(menu.GetBotoesSalvar(), 5, 1))
         btnPesquisar.Enabled = False
     End Function
 

@@ -200,10 +200,10 @@ Partial Public Class PLanoCOntaIntens
             'verifica se inseriu ou nao
             If Me.dr.Read Then
                 If RTrim(Me.edtflagincatu.Value) = "I" Then
-                    Me.lblpcicodigo.Text = CType(Me.dr.Item("Codigo"), String)
+                    Me.lblpcicodigo.Text = Me.dr.Item("Codigo")
                     Me.ClientScripts.ClientAlert("O Registro foi Incluído com sucesso!")
                 Else
-                    Me.lblpcicodigo.Text = CType(Me.dr.Item("Codigo"), String)
+                    Me.lblpcicodigo.Text = Me.dr.Item("Codigo")
                     Me.ClientScripts.ClientAlert("O Registro foi Alterado com sucesso!")
                 End If
                 GravaRegistro = True
@@ -225,7 +225,7 @@ Partial Public Class PLanoCOntaIntens
         'Quando excluir o último registro é necessário zerar as alterações na identidade da tabela
         'Pois assim é necessário que na próxima inclusão o código seja o próximo
 
-        If (Not RTrim(Me.lblpcicodigo.Text) = "") And (RTrim(Not Me.lblpcicodigo.Text = "0")) Then
+        If (Not RTrim(Me.lblpcicodigo.Text) = "") And (Not Me.lblpcicodigo.Text = "0") Then
 
             RotinasDll.ExecSql("banco", "stpWebExcluiPlanoContaItem", "StoredProcedure")
             RotinasDll.AddValue("@pciCodigo", Me.lblpcicodigo.Text, SqlDbType.Int)
@@ -280,13 +280,13 @@ Partial Public Class PLanoCOntaIntens
                 Me.RotinasDll.Comando.Connection.Open()
                 Me.dr = Me.RotinasDll.Comando.ExecuteReader
                 If Me.dr.Read Then
-                    Me.lstFpgCodigo.SelectedValue = RTrim(CType(Me.dr.Item("FpgCodigo"), String))
-                    Me.rdbsituacao.SelectedValue = RTrim(CType(Me.dr.Item("FlagSituacao"), String))
-                    Me.lstClsDescricao.SelectedValue = RTrim(CType(Me.dr.Item("ClsCodigo"), String))
+                    Me.lstFpgCodigo.SelectedValue = RTrim(Me.dr.Item("FpgCodigo"))
+                    Me.rdbsituacao.SelectedValue = RTrim(Me.dr.Item("FlagSituacao"))
+                    Me.lstClsDescricao.SelectedValue = RTrim(Me.dr.Item("ClsCodigo"))
                     PopulaDescricaotitulo()
-                    Me.lstTicDescricao.SelectedValue = RTrim(CType(Me.dr.Item("TicCodigo"), String))
-                    Me.lstfuncodigo.SelectedValue = RTrim(CType(Me.dr.Item("funcodigo"), String))
-                    Me.edtVlrTotal.Text = RTrim(CType(Me.dr.Item("PCIvalor"), String))
+                    Me.lstTicDescricao.SelectedValue = RTrim(Me.dr.Item("TicCodigo"))
+                    Me.lstfuncodigo.SelectedValue = RTrim(Me.dr.Item("funcodigo"))
+                    Me.edtVlrTotal.Text = RTrim(Me.dr.Item("PCIvalor"))
                 Else
                     Me.ClientScripts.ClientAlert("Plano Conta Não Encontrado")
                 End If
@@ -418,7 +418,7 @@ Partial Public Class PLanoCOntaIntens
 
     Public Sub RetornacLIENTE(ByVal source As Object, ByVal e As DataGridCommandEventArgs)
         Me.lblstatus.Text = ""
-        Me.lblpcicodigo.Text = RTrim(CType(e.Item, TableRow).Cells(0).Text + " ")
+        Me.lblpcicodigo.Text = RTrim(e.Item.Cells(0).Text + " ")
         MOSTRADADOS()
         BotoesMostrar()
         DESABILITACAMPOS()

@@ -79,7 +79,7 @@ Public Class index
         Dim dr As SqlDataReader
 
         stpcontas = "StpmobileContabanco"
-        cmd = New SqlCommand(stpcontas.ToString, conn)
+        cmd = New SqlCommand(stpcontas, conn)
 
         Try
             conn.Open()
@@ -114,7 +114,7 @@ Public Class index
         Dim cmd As SqlCommand
         Dim dr As SqlDataReader
         stprelbalancete = "StpWebRelBalanceteAnual @ano , @conta"
-        cmd = New SqlCommand(stprelbalancete.ToString, conn)
+        cmd = New SqlCommand(stprelbalancete, conn)
         cmd.Parameters.Add("@ano", SqlDbType.VarChar).Value = edtano.Text
         cmd.Parameters.Add("@conta", SqlDbType.VarChar).Value = edtconta.Text
 
