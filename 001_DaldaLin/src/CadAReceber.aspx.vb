@@ -548,41 +548,41 @@ Public Class CadAReceber
     End Sub
 
     Sub validacampos()
-        Dim teste, teste2, teste3, teste4, teste5 As String
-        teste = ""
-        teste2 = ""
-        teste3 = ""
-        teste4 = ""
-        teste5 = ""
+        Dim mskbanco, mskclassificacao, mskdescricao, mskfuncodigo, mskfpgcodigo As String
+        mskbanco = ""
+        mskclassificacao = ""
+        mskdescricao = ""
+        mskfuncodigo = ""
+        mskfpgcodigo = ""
 
         If lstconta.SelectedItem.Value = 0 Then
-            teste = ""
+            mskbanco = ""
         Else
-            teste = "certo"
+            mskbanco = "certo"
         End If
 
         If lstClsDescricao.SelectedItem.Value = 0 Then
-            teste2 = ""
+            mskclassificacao = ""
         Else
-            teste2 = "certo"
+            mskclassificacao = "certo"
         End If
 
         If lstTicDescricao.SelectedItem.Value = 0 Then
-            teste3 = ""
+            mskdescricao = ""
         Else
-            teste3 = "certo"
+            mskdescricao = "certo"
         End If
 
         If lstfuncodigo.SelectedItem.Value = 0 Then
-            teste4 = ""
+            mskfuncodigo = ""
         Else
-            teste4 = "certo"
+            mskfuncodigo = "certo"
         End If
 
         If lstFpgCodigo.SelectedItem.Value = 0 Then
-            teste5 = ""
+            mskfpgcodigo = ""
         Else
-            teste5 = "certo"
+            mskfpgcodigo = "certo"
         End If
 
 
@@ -590,11 +590,11 @@ Public Class CadAReceber
 
         Validacao.allvalidator(edtRecDtVencimento.Text, "nulo", "Data de Vencimento", "", campos)
         Validacao.allvalidator(edtRecVlrTotalRecebido.Text, "nulo", "Valor", "", campos)
-        Validacao.allvalidator(teste5, "nulo", "Forma Pagamento", "", campos)
-        Validacao.allvalidator(teste4, "nulo", "Funcionário", "", campos)
-        Validacao.allvalidator(teste2, "nulo", "Classificação", "", campos)
-        Validacao.allvalidator(teste3, "nulo", "Descricao Titulo", "", campos)
-        Validacao.allvalidator(teste, "nulo", "Conta", "", campos)
+        Validacao.allvalidator(mskfpgcodigo, "nulo", "Forma Pagamento", "", campos)
+        Validacao.allvalidator(mskfuncodigo, "nulo", "Funcionário", "", campos)
+        Validacao.allvalidator(mskclassificacao, "nulo", "Classificação", "", campos)
+        Validacao.allvalidator(mskdescricao, "nulo", "Descricao Titulo", "", campos)
+        Validacao.allvalidator(mskbanco, "nulo", "Conta", "", campos)
         Validacao.allvalidator(edtRecDtVencimento.Text, "nulo", "Data de Vencimento", "", campos)
         Validacao.allvalidator(edtRecVlrTotalRecebido.Text, "nulo", "Valor Total a Pagar", "finaliza", campos)
 

@@ -233,9 +233,9 @@ Public Class Digitalizar
                 edtExtensao.Text = Mid(System.IO.Path.GetExtension(filUpload.Value), 2)
                 If UCase(edtExtensao.Text) = "JPG" Or UCase(edtExtensao.Text) = "GIF" Or UCase(edtExtensao.Text) = "PNG" Or UCase(edtExtensao.Text) = "CDR" Or UCase(edtExtensao.Text) = "BMP" Or UCase(edtExtensao.Text) = "DOC" Or UCase(edtExtensao.Text) = "XLS" Or UCase(edtExtensao.Text) = "TXT" Or UCase(edtExtensao.Text) = "PDF" Then
                     Response.Buffer = True
-                    Dim Caminho1, Caminho2
-                    Caminho1 = UCase(LTrim(RTrim(edtMovcodigo.Text)))
-                    Caminho2 = RTrim(LTrim(ConfigurationSettings.AppSettings("CaminhoDigitalizacao") & Caminho1 & "\"))
+                    Dim PastaMovimento, CaminhoPasta
+                    PastaMovimento = UCase(LTrim(RTrim(edtMovcodigo.Text)))
+                    CaminhoPasta = RTrim(LTrim(ConfigurationSettings.AppSettings("CaminhoDigitalizacao") & PastaMovimento & "\"))
 
                     'Rotina para verificar se o diretorio referente a chave-movcodigo existe. 
                     'Nao existindo eh criado
@@ -246,7 +246,7 @@ Public Class Digitalizar
                         dr = RotinasDll.Comando.ExecuteReader()
                         If dr.Read Then
                             If RTrim(dr("contador")) = 0 Then
-                                MkDir(Caminho2)
+                                MkDir(CaminhoPasta)
                             End If
                         End If
                     Catch ex As Exception
@@ -260,7 +260,7 @@ Public Class Digitalizar
                             Dim upFile As HttpPostedFile
                             If Not IsNothing(filUpload.PostedFile) Then
                                 Dim info As New System.IO.FileInfo(filUpload.PostedFile.FileName)
-                                Dim SaveLocation As String = Caminho2 & info.Name
+                                Dim SaveLocation As String = CaminhoPasta & info.Name
                                 upFile = filUpload.PostedFile
                                 upFile.SaveAs(SaveLocation)
                                 lblstatus.Text = "Arquivo " & edtOpeCaminho.Text & " Salvo com sucesso !!!"
@@ -399,7 +399,7 @@ Public Class Digitalizar
         Response.Redirect(edtcaminhovoltar.Text & "?movcodigo=" & edtMovcodigo.Text)
     End Sub
 
-    Private Sub DgConsulta_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DgConsulta.ItemCommand
+    Private Sub DgConsulta_ItemCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DgConsulta.ItemCommand
 
         
         edtOpeCaminho.Text = RTrim(LTrim(e.Item.Cells(1).Text))

@@ -53,11 +53,11 @@ Public Class Login
         Dim cookiestr As String
         Dim ticket As FormsAuthenticationTicket
         Dim usuario As String = Replace(edtusuario.Text, "'", " ")
-        Dim admin As Boolean = False
+        Dim persistente As Boolean = False
         Dim senha As String = Replace(edtsenha.Text, "'", " ")
 
         ' the second part of the name is left empty: the password is not kept in the ticket (cookie)
-        ticket = New FormsAuthenticationTicket(1, usuario & "&&" & Perfil, Date.Now, Date.Now.AddMinutes(30), admin, "", FormsAuthentication.FormsCookiePath)
+        ticket = New FormsAuthenticationTicket(1, usuario & "&&" & Perfil, Date.Now, Date.Now.AddMinutes(30), persistente, "", FormsAuthentication.FormsCookiePath)
 
         cookiestr = FormsAuthentication.Encrypt(ticket)
 

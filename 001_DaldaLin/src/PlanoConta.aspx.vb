@@ -470,7 +470,7 @@ Public Class PlanoConta
     End Sub
 
     Sub validacampos()
-        Dim pb As String
+        Dim mensagem As String
         Dim aux As String
 
         aux = ""
@@ -482,13 +482,13 @@ Public Class PlanoConta
         End If
 
         ' VB does not interpret \n; it stays as a backslash followed by n.
-        pb = "Atenção! Verifique o(s) seguinte(s) campo(s): \n"
-        Validacao.allvalidator(Me.edtDescricao.Text, "nulo", "Descricao / Nome do Plano de contas", "", pb)
-        Validacao.allvalidator(Me.edtdiavencimenento.Text, "nulo", "Dia para Vencimento", "", pb)
-        Validacao.allvalidator(Me.edtanovigencia.Text, "nulo", "Ano de Vigência", "", pb)
-        Validacao.allvalidator(Me.edtObservacoes.Text, "nulo", "Observações", "", pb)
-        ' The "finaliza" call must stay last; the earlier calls only add to pb.
-        Validacao.allvalidator(aux, "nulo", "Conta", "finaliza", pb)
+        mensagem = "Atenção! Verifique o(s) seguinte(s) campo(s): \n"
+        Validacao.allvalidator(Me.edtDescricao.Text, "nulo", "Descricao / Nome do Plano de contas", "", mensagem)
+        Validacao.allvalidator(Me.edtdiavencimenento.Text, "nulo", "Dia para Vencimento", "", mensagem)
+        Validacao.allvalidator(Me.edtanovigencia.Text, "nulo", "Ano de Vigência", "", mensagem)
+        Validacao.allvalidator(Me.edtObservacoes.Text, "nulo", "Observações", "", mensagem)
+        ' The "finaliza" call must stay last; the earlier calls only add to mensagem.
+        Validacao.allvalidator(aux, "nulo", "Conta", "finaliza", mensagem)
 
     End Sub
 

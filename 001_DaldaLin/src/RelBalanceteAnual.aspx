@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="DaldaLin.RElBalanceteAnual" %>
+<%@ Page AutoEventWireup="false" Inherits="DaldaLin.RelBalanceteAnual" %>
 <html>
 <head><title>Balancete Anual</title></head>
 <body>

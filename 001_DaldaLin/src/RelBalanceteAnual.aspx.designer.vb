@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Public Class RElBalanceteAnual
+Partial Public Class RelBalanceteAnual
 
     '''<summary>
     '''Controle lblstatus.

@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Public Class RElBalanceteAnual
+Public Class RelBalanceteAnual
     Inherits System.Web.UI.Page
     ''' <summary>
     ''' Report path and connection settings are read from AppSettings each time the page object is

@@ -206,33 +206,33 @@ Public Class baixatitulo
     End Sub
     Public Function ListaOrdem(ByVal Nome_Check As String, ByVal DataGrid As DataGrid) As Object
         Dim Item As DataGridItem
-        Dim Tb As TextBox
-        Dim Tb2 As TextBox
-        Dim vcor As DropDownList
+        Dim edtDataConc As TextBox
+        Dim edtDataPag As TextBox
+        Dim lstPagamento As DropDownList
         Dim mensagem As String = "Verifique os seguintes : \n"
-        Dim x As Integer = 1
+        Dim resultado As Integer = 1
         For Each Item In DataGrid.Items
 
-            Tb2 = Item.FindControl("edtgriddtpag")
-            Tb = Item.FindControl("edtgriddtconc")
+            edtDataPag = Item.FindControl("edtgriddtpag")
+            edtDataConc = Item.FindControl("edtgriddtconc")
             ' Rows with both dates filled must also contain lstgriddtpag, because its selected
             ' value is read without a Nothing check.
-            vcor = Item.FindControl("lstgriddtpag")
+            lstPagamento = Item.FindControl("lstgriddtpag")
 
             ' A row is saved only when both dates are filled. Rows with one date or none are left
             ' unchanged.
-            If Not IsNothing(Tb2) And Not IsNothing(Tb) Then
-                If Tb2.Text <> "" And Tb.Text <> "" Then
+            If Not IsNothing(edtDataPag) And Not IsNothing(edtDataConc) Then
+                If edtDataPag.Text <> "" And edtDataConc.Text <> "" Then
                     ' Cells(0) of each row carries the movement code passed to
                     ' stpWebGravaBaixaTitulo.
-                    If Not Gravar(DataGrid.Items(Item.ItemIndex).Cells(0).Text, Tb2.Text, Tb.Text, vcor.SelectedItem.Value) Then
-                        x = -1
+                    If Not Gravar(DataGrid.Items(Item.ItemIndex).Cells(0).Text, edtDataPag.Text, edtDataConc.Text, lstPagamento.SelectedItem.Value) Then
+                        resultado = -1
                         mensagem = mensagem & DataGrid.Items(Item.ItemIndex).Cells(0).Text & "\n"
                     End If
                 End If
             End If
         Next
-        If x <> -1 Then
+        If resultado <> -1 Then
             ClientScripts.ClientAlert("TODOS OS TITULOS COM DATA PAGAMENTO E DATA CONCILIAÇÃO FORAM BAIXADOS COM SUCESSO!")
         Else
             ClientScripts.ClientAlert(mensagem)

@@ -221,9 +221,9 @@ Public Class cadCurso
             Else
                 ClientScripts.ClientAlert("Ocorreu um erro ao inserir o registro. Por favor inclua-o novamente!")
             End If
-        Catch b As Exception
+        Catch ex As Exception
             ' Errors are only shown as an alert. Execution continues to the Close below.
-            ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & b.Message)
+            ClientScripts.ClientAlert("ERRO INCLUSÃO/ALTERAÇÃO : " & ex.Message)
         End Try
         RotinasDll.Comando.Connection.Close() 'sempre fechar a conexão com o banco
     End Function
@@ -239,8 +239,8 @@ Public Class cadCurso
                 RotinasDll.Comando.ExecuteReader()
                 ClientScripts.ClientAlert("O Registro foi Excluído com sucesso!")
                 ExcluiRegistro = True
-            Catch b As Exception
-                ClientScripts.ClientAlert("ERRO Exclusão : " & b.Message)
+            Catch ex As Exception
+                ClientScripts.ClientAlert("ERRO Exclusão : " & ex.Message)
                 ' Reloads the fields after a failed delete, which the caller then leaves on
                 ' screen.
                 MOSTRADADOS()
@@ -266,8 +266,8 @@ Public Class cadCurso
                 DgPesquisa.DataSource = dr
                 DgPesquisa.DataBind()
 
-            Catch b As Exception
-                ClientScripts.ClientAlert(b.Message)
+            Catch ex As Exception
+                ClientScripts.ClientAlert(ex.Message)
                 BotoesErro()
             End Try
             'sempre verificar o status da conexão -> tem q estar fechada para poder abrir novamente 
@@ -311,8 +311,8 @@ Public Class cadCurso
                     ClientScripts.ClientAlert("Curso Não Encontrado")
                 End If
 
-            Catch b As Exception
-                ClientScripts.ClientAlert("ERRO EXIBIÇÃO : " & b.Message)
+            Catch ex As Exception
+                ClientScripts.ClientAlert("ERRO EXIBIÇÃO : " & ex.Message)
             End Try
             RotinasDll.Comando.Connection.Close() 'sempre fechar a conexão com o banco
         End If

@@ -606,31 +606,31 @@ Public Class CadAluTurma
     End Sub 'Limpa os campos de cadastro, liberando o formulário para nova inclusão.
 
     Sub validacampos()
-        Dim valcampoforn As String
+        Dim valcampoformConta As String
 
         ' List values are compared as numbers, so each must be numeric text. A list still on its 0
         ' placeholder yields an empty string, which the "nulo" checks below report as a missing
         ' field.
         If lstConta.SelectedItem.Value = 0 Then
-            valcampoforn = ""
+            valcampoformConta = ""
         Else
-            valcampoforn = "certo"
+            valcampoformConta = "certo"
         End If
 
-        Dim valcampoformSerie As String
+        Dim valcampoformCurso As String
 
         If lstCurDescricao.SelectedItem.Value = 0 Then
-            valcampoformSerie = ""
+            valcampoformCurso = ""
         Else
-            valcampoformSerie = "certo"
+            valcampoformCurso = "certo"
         End If
 
-        Dim valcampoformcurcodigo As String
+        Dim valcampoformTurma As String
 
         If lstTurCodigo.SelectedItem.Value = 0 Then
-            valcampoformcurcodigo = ""
+            valcampoformTurma = ""
         Else
-            valcampoformcurcodigo = "certo"
+            valcampoformTurma = "certo"
         End If
 
         Dim valcampoformFunCodigo As String
@@ -660,9 +660,9 @@ Public Class CadAluTurma
         Validacao.allvalidator(valcampoformfpgCodigo, "nulo", "Forma Pagamento", "", msg)
         Validacao.allvalidator(valcampoformFunCodigo, "nulo", "Funcionário", "", msg)
 
-        Validacao.allvalidator(valcampoformcurcodigo, "nulo", "Turma", "", msg)
-        Validacao.allvalidator(valcampoformSerie, "nulo", "Curso", "", msg)
-        Validacao.allvalidator(valcampoforn, "nulo", "Conta", "", msg)
+        Validacao.allvalidator(valcampoformTurma, "nulo", "Turma", "", msg)
+        Validacao.allvalidator(valcampoformCurso, "nulo", "Curso", "", msg)
+        Validacao.allvalidator(valcampoformConta, "nulo", "Conta", "", msg)
 
         ' Only this last call passes "finaliza"; keep it last when adding fields.
         Validacao.allvalidator(lstCurDescricao.SelectedValue, "nulo", "CURSO", "finaliza", msg)

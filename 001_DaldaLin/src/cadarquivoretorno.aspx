@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="DaldaLin.WebForm1" %>
+<%@ Page AutoEventWireup="false" Inherits="DaldaLin.CadArquivoRetorno" %>
 <html>
 <head><title>Arquivo retorno</title></head>
 <body>

@@ -7,7 +7,7 @@ Imports Microsoft.VisualBasic
 ''' These button fields get a control only if the markup has controls with the same IDs; if not,
 ''' they stay Nothing and the Enabled assignments below fail.
 ''' </summary>
-Public Class WebForm1
+Public Class CadArquivoRetorno
     Inherits System.Web.UI.Page
     Public webforms As New webforms
     Public RotinasDll As New Rotinas

@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="DaldaLin.PLanoCOntaIntens" %>
+<%@ Page AutoEventWireup="false" Inherits="DaldaLin.PlanoContaItens" %>
 <html>
 <head><title>Itens do plano de contas</title></head>
 <body>

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Public Class PLanoCOntaIntens
+Partial Public Class PlanoContaItens
 
     '''<summary>
     '''Controle edtflagincatu.

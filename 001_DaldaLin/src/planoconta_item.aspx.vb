@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Imports System.Web.UI.WebControls
 Imports library
 
-Partial Public Class PLanoCOntaIntens
+Partial Public Class PlanoContaItens
     Inherits System.Web.UI.Page
 
     Public webforms As New WebForms
@@ -325,11 +325,11 @@ Partial Public Class PLanoCOntaIntens
 
 
     Public Sub validacampos()
-        Dim formpgto As String
+        Dim classificacao As String
         If CType(Me.lstClsDescricao.SelectedItem.Value, Double) = 0 Then
-            formpgto = ""
+            classificacao = ""
         Else
-            formpgto = "certo"
+            classificacao = "certo"
         End If
         Dim descricaotitulo As String
         If CType(Me.lstTicDescricao.SelectedItem.Value, Double) = 0 Then
@@ -356,7 +356,7 @@ Partial Public Class PLanoCOntaIntens
         Dim mensagemCabecalho As String = "Atenção! Verifique o(s) seguinte(s) campo(s): \n"
         Me.Validacao.allvalidator(formapagamento, "nulo", "Forma Pagamento", "", mensagemCabecalho)
         Me.Validacao.allvalidator(funcionario, "nulo", "Funcionário", "", mensagemCabecalho)
-        Me.Validacao.allvalidator(formpgto, "nulo", "Classificação", "", mensagemCabecalho)
+        Me.Validacao.allvalidator(classificacao, "nulo", "Classificação", "", mensagemCabecalho)
         Me.Validacao.allvalidator(descricaotitulo, "nulo", "Descricao Titulo", "", mensagemCabecalho)
 
         Me.Validacao.allvalidator(edtVlrTotal.Text, "nulo", "Valor Total a Pagar", "finaliza", mensagemCabecalho)
