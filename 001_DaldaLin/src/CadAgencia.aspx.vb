@@ -55,7 +55,7 @@ Public Class CadAgencia
 #End Region
 
     Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
-        'CODEGEN: O Web Form Designer é necessário para a chamada método WebFormInit.
+        'CODEGEN: O Web Form Designer é necessário para a chamada do método InitializeComponent.
         'Não o modifique usando o editor de códigos.
         InitializeComponent()
     End Sub

@@ -243,7 +243,6 @@ Public Class CadAluno
 #End Region
 
 #Region "Botão Incluir"
-    'ok
     Sub btnIncluirClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         lblDataCadastro.Text = String.Format("{0:dd/MM/yyyy}", Date.Now)
@@ -257,7 +256,6 @@ Public Class CadAluno
 #End Region
 
 #Region "Botão Alterar"
-    'ok
     Sub btnAlterarClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         edtflagincatu.Value = "A"
         HabilitaCampos()
@@ -269,7 +267,6 @@ Public Class CadAluno
 #End Region
 
 #Region "Botão Salvar"
-    'ok
     Sub btnSalvarClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         ValidaCampos()
@@ -287,7 +284,6 @@ Public Class CadAluno
 #End Region
 
 #Region "Botão Excluir"
-    '(Ok)
     Sub btnExcluirClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         If ExcluiAluno() Then
@@ -301,7 +297,6 @@ Public Class CadAluno
 #End Region
 
 #Region "Botão Pesquisar"
-    'Ok
     Sub btnPesquisarClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         pesquisa()
     End Sub
@@ -342,7 +337,6 @@ Public Class CadAluno
 #End Region
 
 #Region "Botão Cancelar"
-    'ok
     Sub btnCancelarClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         DesabilitaCampos()
         If RTrim(edtflagincatu.Value) = "I" Then
