@@ -9,7 +9,7 @@ export MONO_IOMAP=all
 for p in "$RUN"/*.pid; do [ -f "$p" ] && kill "$(cat "$p")" 2>/dev/null || true; done
 sleep 1
 rm -rf "$RUN/mariadb" "$RUN/digitalizacao"; mkdir -p "$RUN/digitalizacao"
-ln -sfn "$RUN/digitalizacao" "$ROOT/001_DaldaLin/src/digitalizacao"
+ln -sfn "$RUN/digitalizacao" "$ROOT/DaldaLin/src/digitalizacao"
 
 dotnet build "$ROOT/DaldaLin.sln" -nologo -v q
 
@@ -27,9 +27,9 @@ MARIADB_PORT=3307 nohup dotnet "$ROOT/stubs/SqlServer/bin/Debug/net10.0/SqlServe
 echo $! > "$RUN/sqlserver.pid"
 
 # Each web root behind fastcgi-mono-server4, nginx in front; nginx sends every spelling of a page name to its file.
-nohup fastcgi-mono-server4 /applications=/:"$ROOT/001_DaldaLin/src/" /socket=tcp:127.0.0.1:9000 >"$RUN/daldalin.log" 2>&1 &
+nohup fastcgi-mono-server4 /applications=/:"$ROOT/DaldaLin/src/" /socket=tcp:127.0.0.1:9000 >"$RUN/daldalin.log" 2>&1 &
 echo $! > "$RUN/daldalin.pid"
-nohup fastcgi-mono-server4 /applications=/:"$ROOT/002_RenvoDex/src/" /socket=tcp:127.0.0.1:9001 >"$RUN/renvodex.log" 2>&1 &
+nohup fastcgi-mono-server4 /applications=/:"$ROOT/RenvoDex/src/" /socket=tcp:127.0.0.1:9001 >"$RUN/renvodex.log" 2>&1 &
 echo $! > "$RUN/renvodex.pid"
 site() {
   cat <<CONF
@@ -56,8 +56,8 @@ events {}
 http {
   access_log off;
   client_max_body_size 20m;
-$(site 8080 "$ROOT/001_DaldaLin/src" default.htm 9000)
-$(site 8081 "$ROOT/002_RenvoDex/src" index.aspx 9001)
+$(site 8080 "$ROOT/DaldaLin/src" default.htm 9000)
+$(site 8081 "$ROOT/RenvoDex/src" index.aspx 9001)
 }
 CONF
 nginx -c "$RUN/nginx.conf" -p "$RUN"

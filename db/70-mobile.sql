@@ -1,4 +1,4 @@
--- Procedures of the mobile page (002_RenvoDex/src/index.aspx.vb); StpWebRelBalanceteAnual also serves the report
+-- Procedures of the mobile page (RenvoDex/src/index.aspx.vb); StpWebRelBalanceteAnual also serves the report
 -- RelBalanceteAnual. An account's balance counts the paid (MovFlagBaixa 'S'), active movements: receipts (TmoCodigo 1)
 -- add, payments (2) subtract, each worth MovValor + MovVlrJuros + MovVlrEncargos - MovVlrDesconto.
 DELIMITER //

@@ -1,5 +1,5 @@
 ' Stand-in for the ASP.NET mobile controls (System.Web.Mobile.dll holds no types under Mono): only what
-' 002_RenvoDex's index uses. A MobilePage shows one form at a time, the first one until the code sets another.
+' RenvoDex's index uses. A MobilePage shows one form at a time, the first one until the code sets another.
 Imports System.Web.UI
 
 Public Class MobilePage

@@ -1,4 +1,4 @@
-' The mobile page (002_RenvoDex index.aspx on 8081): sign in, account balances, annual balance, Voltar.
+' The mobile page (RenvoDex index.aspx on 8081): sign in, account balances, annual balance, Voltar.
 Public Class MobileTests
     Private Shared Function Entrar() As Navegador
         Dim navegador As New Navegador("http://127.0.0.1:8081/")
